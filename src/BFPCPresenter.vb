@@ -180,7 +180,7 @@ Public WriteOnly Property SACS() As IBFPCService
     ''' <summary>
     ''' ActiveOnly is passed straight through to choose between active and all documentation topics.
     ''' </summary>
-    Public ReadOnly Property SACSDataset(ByVal ActiveOnly As Boolean) As ClientList(Of cBFPCDocType)
+    Default Public ReadOnly Property SACSDataset(ByVal ActiveOnly As Boolean) As ClientList(Of cBFPCDocType)
         Get
             Return _SACS.GetBFPCDOCs(ActiveOnly)
         End Get

@@ -15,9 +15,9 @@ Partial Class BreastFeedingPeerCounseling
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
-        Me.bsPregnancy = New System.Windows.Forms.BindingSource(Me.components)
+        Me.bsPregnancy = New TALMEBEX.Infrastructure.Control.WICBindingSource(Me.components)
         Me.lblContactDate = New System.Windows.Forms.Label()
-        Me.bsBFPCContact = New System.Windows.Forms.BindingSource(Me.components)
+        Me.bsBFPCContact = New TALMEBEX.Infrastructure.Control.WICBindingSource(Me.components)
         Me.lblPeerCounselor = New System.Windows.Forms.Label()
         Me.cboPeerCounselor = New TALMEBEX.Infrastructure.Control.WICComboBox()
         Me.cboContactType = New TALMEBEX.Infrastructure.Control.WICComboBox()
@@ -558,8 +558,8 @@ Partial Class BreastFeedingPeerCounseling
     Friend WithEvents chklstPostPartum As TALMEBEX.Infrastructure.Control.WICCheckedListBox
     Friend WithEvents lblPrenatal As System.Windows.Forms.Label
     Friend WithEvents lblPostpartum As System.Windows.Forms.Label
-    Friend WithEvents bsPregnancy As System.Windows.Forms.BindingSource
-    Friend WithEvents bsBFPCContact As System.Windows.Forms.BindingSource
+    Friend WithEvents bsPregnancy As TALMEBEX.Infrastructure.Control.WICBindingSource
+    Friend WithEvents bsBFPCContact As TALMEBEX.Infrastructure.Control.WICBindingSource
     Friend WithEvents baseNavigatorPreg As TALMEBEX.Infrastructure.Control.NavigatorUserControl
     Friend WithEvents bsAllTypeCd As System.Windows.Forms.BindingSource
     Friend WithEvents pnlTopics As System.Windows.Forms.Panel

@@ -465,6 +465,8 @@ Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
 
     Protected Overrides Sub SetSecurity()
         Dim unitAccess As TALMEBEX.Infrastructure.Interface.IUnitAccess = Nothing
+        ' Mono's binding sources move position while InitializeComponent runs, before the presenter is injected.
+        If _presenter Is Nothing Then Exit Sub
 
         ' When a record is current, access is asked for against its insert date in local time.
         ' Otherwise it is asked for with no date.
@@ -788,7 +790,7 @@ sections_change:
     End Sub
 
 
-    Private Sub dtmProgramExitDate_ValidDateEntered(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dtmProgramExitDate_ValidDateEntered(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtmProgramExitDate.ValidDateEntered
         _lastEventControlName = dtmProgramExitDate.Name
     End Sub
 

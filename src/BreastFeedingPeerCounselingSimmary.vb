@@ -477,7 +477,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                         End If
                     Next
 
-                    ReadonlySerializedInvItem = _presenter.Item(SerItem_ID)
+                    ReadonlySerializedInvItem = _presenter.CurrentSerializedInventory(SerItem_ID)
 
                     For Each BFsupply As ClinicServicesDataModule.Interface.BusinessEntities.cBFSupply In breastpump.cBFSupplyList
 
@@ -1161,7 +1161,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                                     SerItem_ID = invhistroy.SII_ID
                                 End If
                             Next
-                            ReadonlySerializedInvItem = _presenter.Item(SerItem_ID)
+                            ReadonlySerializedInvItem = _presenter.CurrentSerializedInventory(SerItem_ID)
                             Dim NonSerList As New ClientList(Of OperationController.Interface.BusinessEntities.cNonSerializedInventoryTypeReadonly)
 
                             For Each BFsupply As ClinicServicesDataModule.Interface.BusinessEntities.cBFSupply In breastpump.cBFSupplyList
@@ -1282,7 +1282,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                     line.Add(New PrintSystemHelper.PrintObject("Infant Current Age:", fonts, Brushes.Black, (leftMargin)))
                     ' Every contact prints the same current infant ages and weights gathered
                     ' above, not values as of the contact date.
-                    For Each str In PrintSystemHelper.SplitStringByLengthAndCRLF(ArrayListToString(_infCurrAge, ","), strLen)
+                    For Each str As String In PrintSystemHelper.SplitStringByLengthAndCRLF(ArrayListToString(_infCurrAge, ","), strLen)
                         line.Add(New PrintSystemHelper.PrintObject(str.Replace(vbNewLine, String.Empty), fonts, Brushes.Black, (leftMargin + 1.5)))
                         lines.Add(line)
                         line = New PrintSystemHelper.PrintLine
@@ -1290,7 +1290,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                     Next
                     line = New PrintSystemHelper.PrintLine
                     line.Add(New PrintSystemHelper.PrintObject("Infant Current Weight:", fonts, Brushes.Black, (leftMargin)))
-                    For Each str In PrintSystemHelper.SplitStringByLengthAndCRLF(ArrayListToString(_infCurrWeight, ","), strLen)
+                    For Each str As String In PrintSystemHelper.SplitStringByLengthAndCRLF(ArrayListToString(_infCurrWeight, ","), strLen)
                         line.Add(New PrintSystemHelper.PrintObject(str.Replace(vbNewLine, String.Empty), fonts, Brushes.Black, (leftMargin + 1.5)))
                         lines.Add(line)
                         line = New PrintSystemHelper.PrintLine
@@ -1298,14 +1298,14 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                     Next
                     line = New PrintSystemHelper.PrintLine
                     line.Add(New PrintSystemHelper.PrintObject("Content Topics:", fonts, Brushes.Black, (leftMargin)))
-                    For Each str In PrintSystemHelper.SplitStringByLengthAndCRLF(ArrayListToString(contact.BFTopics, ", "), strLen)
+                    For Each str As String In PrintSystemHelper.SplitStringByLengthAndCRLF(ArrayListToString(contact.BFTopics, ", "), strLen)
                         line.Add(New PrintSystemHelper.PrintObject(str.Replace(vbNewLine, String.Empty), fonts, Brushes.Black, (leftMargin + 1.5)))
                         lines.Add(line)
                         line = New PrintSystemHelper.PrintLine
                     Next
                     line = New PrintSystemHelper.PrintLine
                     line.Add(New PrintSystemHelper.PrintObject("Notes:", fonts, Brushes.Black, (leftMargin)))
-                    For Each str In PrintSystemHelper.SplitStringByLengthAndCRLF(contact.NotesNull, strLen)
+                    For Each str As String In PrintSystemHelper.SplitStringByLengthAndCRLF(contact.NotesNull, strLen)
                         line.Add(New PrintSystemHelper.PrintObject(str.Replace(vbNewLine, String.Empty), fonts, Brushes.Black, (leftMargin + 1.5)))
                         lines.Add(line)
                         line = New PrintSystemHelper.PrintLine

@@ -1,0 +1,252 @@
+Namespace TALMEBEX.Infrastructure.Control
+
+    Public Enum AcceptedType
+        Unknown
+    End Enum
+
+    ''' <summary>
+    ''' A BindingSource that works out the list of a DataSource and DataMember pair itself: the member's
+    ''' value on the current item of a parent source, or an empty list of the member's type while there
+    ''' is none. Mono's own handling lists the wrong items while a parent is being rebound, and clears a
+    ''' member set on a type. Current is Nothing while the position is outside the list.
+    ''' </summary>
+    Public Class WICBindingSource : Inherits BindingSource
+        Private _source As Object
+        Private _member As String = String.Empty
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal container As IContainer)
+            MyBase.New(container)
+        End Sub
+
+        Public Shadows ReadOnly Property Current As Object
+            Get
+                If Position < 0 OrElse Position >= Count Then Return Nothing
+                Return MyBase.Current
+            End Get
+        End Property
+
+        Public Shadows Property DataSource As Object
+            Get
+                Return _source
+            End Get
+            Set(ByVal value As Object)
+                Dim parent As BindingSource = TryCast(_source, BindingSource)
+                If parent IsNot Nothing Then RemoveHandler parent.CurrentChanged, AddressOf ShowList
+                _source = value
+                parent = TryCast(value, BindingSource)
+                If parent IsNot Nothing Then AddHandler parent.CurrentChanged, AddressOf ShowList
+                ShowList()
+            End Set
+        End Property
+
+        Public Shadows Property DataMember As String
+            Get
+                Return _member
+            End Get
+            Set(ByVal value As String)
+                _member = If(value, String.Empty)
+                ShowList()
+            End Set
+        End Property
+
+        Private ReadOnly Property ListSource As Object
+            Get
+                Return MyBase.DataSource
+            End Get
+        End Property
+
+        Private Sub ShowList()
+            Dim list As Object = _source
+            If _member <> String.Empty AndAlso _source IsNot Nothing Then
+                Dim parent As WICBindingSource = TryCast(_source, WICBindingSource)
+                Dim props As PropertyDescriptorCollection = If(TypeOf _source Is Type, TypeDescriptor.GetProperties(CType(_source, Type)),
+                    ListBindingHelper.GetListItemProperties(If(parent Is Nothing, _source, parent.ListSource)))
+                Dim item As Object = If(parent Is Nothing, Nothing, parent.Current)
+                list = If(item Is Nothing, Activator.CreateInstance(props(_member).PropertyType), props(_member).GetValue(item))
+            End If
+            If list IsNot MyBase.DataSource Then MyBase.DataSource = list
+        End Sub
+    End Class
+
+    ''' <summary>A binding that writes the control's value to its source as soon as it changes.</summary>
+    Public Class WicBinding : Inherits Binding
+        Public Sub New(ByVal propertyName As String, ByVal dataSource As Object, ByVal dataMember As String, ByVal formattingEnabled As Boolean)
+            MyBase.New(propertyName, dataSource, dataMember, formattingEnabled, DataSourceUpdateMode.OnPropertyChanged)
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' A combo box that shows MyList (every item, so a stored value no longer offered still shows) while
+    ''' read-only and offers MyActiveList while editable.
+    ''' </summary>
+    Public Class WICComboBox : Inherits ComboBox
+        Private _myList As Object
+        Private _myActiveList As Object
+        Private _readOnly As Boolean
+
+        Public Property AllowNull As Boolean
+        Public Property Type As AcceptedType
+
+        Public Property MyList As Object
+            Get
+                Return _myList
+            End Get
+            Set(ByVal value As Object)
+                _myList = value
+                ShowList()
+            End Set
+        End Property
+
+        Public Property MyActiveList As Object
+            Get
+                Return _myActiveList
+            End Get
+            Set(ByVal value As Object)
+                _myActiveList = value
+                ShowList()
+            End Set
+        End Property
+
+        Public Property [ReadOnly] As Boolean
+            Get
+                Return _readOnly
+            End Get
+            Set(ByVal value As Boolean)
+                _readOnly = value
+                Enabled = Not value
+                ShowList()
+            End Set
+        End Property
+
+        ''' <summary>Swaps the list without writing to the bound source, then shows the bound value again.</summary>
+        Private ReadOnly Property ListSource As Object
+            Get
+                Return MyBase.DataSource
+            End Get
+        End Property
+
+        Private Sub ShowList()
+            Dim list As Object = If(_readOnly OrElse _myActiveList Is Nothing, _myList, _myActiveList)
+            If list Is DataSource Then Return
+            Dim modes As List(Of DataSourceUpdateMode) = DataBindings.Cast(Of Binding)().Select(Function(b) b.DataSourceUpdateMode).ToList()
+            For Each b As Binding In DataBindings
+                b.DataSourceUpdateMode = DataSourceUpdateMode.Never
+            Next
+            DataSource = list
+            For i As Integer = 0 To modes.Count - 1
+                DataBindings(i).ReadValue()
+                DataBindings(i).DataSourceUpdateMode = modes(i)
+            Next
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' A checked list filled by SetBindingSource: each item shows its DisplayMember and is checked when its
+    ''' ValueMember equals the CheckedMember of a checked entry. Checks made by binding, or while
+    ''' read-only, raise no ItemCheck.
+    ''' </summary>
+    Public Class WICCheckedListBox : Inherits CheckedListBox
+        Private _binding As Boolean
+
+        Public Property CheckedMember As String
+        Public Property ValueMemberOnSelected As String
+        Public Property DisplayMemberOnSelected As String
+        Public Property [ReadOnly] As Boolean
+
+        Public Sub SetBindingSource(Of TItem, TChecked)(ByVal listItems As IList(Of TItem), ByVal checkedItems As IList(Of TChecked))
+            _binding = True
+            Try
+                Items.Clear()
+                For Each item As TItem In listItems
+                    Dim value As Object = MemberValue(item, ValueMember)
+                    Items.Add(item, checkedItems.Any(Function(c) Equals(MemberValue(c, CheckedMember), value)))
+                Next
+            Finally
+                _binding = False
+            End Try
+        End Sub
+
+        Private Shared Function MemberValue(ByVal item As Object, ByVal member As String) As Object
+            If String.IsNullOrEmpty(member) Then Return item
+            Return TypeDescriptor.GetProperties(item)(member).GetValue(item)
+        End Function
+
+        Protected Overrides Sub OnItemCheck(ByVal ice As ItemCheckEventArgs)
+            If _binding Then Return
+            If [ReadOnly] Then
+                ice.NewValue = ice.CurrentValue
+                Return
+            End If
+            MyBase.OnItemCheck(ice)
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' Extends labels and text boxes with the properties the designer sets; Required shows a label in
+    ''' bold while its field must be filled.
+    ''' </summary>
+    <ProvideProperty("Required", GetType(Windows.Forms.Control)), ProvideProperty("NeverResize", GetType(Windows.Forms.Control)),
+     ProvideProperty("CanBeNegative", GetType(Windows.Forms.Control)), ProvideProperty("IntegerLength", GetType(Windows.Forms.Control)),
+     ProvideProperty("ValueType", GetType(Windows.Forms.Control))>
+    Public Class WICExtender : Inherits Component : Implements IExtenderProvider
+        Private ReadOnly _values As New Dictionary(Of String, Object)
+
+        Public Sub New(ByVal container As IContainer)
+            container.Add(Me)
+        End Sub
+
+        Public Function CanExtend(ByVal extendee As Object) As Boolean Implements IExtenderProvider.CanExtend
+            Return TypeOf extendee Is Windows.Forms.Control
+        End Function
+
+        Private Function GetSetting(Of T)(ByVal control As Windows.Forms.Control, ByVal name As String) As T
+            Dim value As Object = Nothing
+            If _values.TryGetValue(control.Name & "." & name, value) Then Return CType(value, T)
+            Return Nothing
+        End Function
+
+        Public Function GetRequired(ByVal control As Windows.Forms.Control) As Boolean
+            Return GetSetting(Of Boolean)(control, "Required")
+        End Function
+
+        Public Sub SetRequired(ByVal control As Windows.Forms.Control, ByVal value As Boolean)
+            _values(control.Name & ".Required") = value
+            control.Font = New Font(control.Font, If(value, FontStyle.Bold, FontStyle.Regular))
+        End Sub
+
+        Public Function GetNeverResize(ByVal control As Windows.Forms.Control) As Boolean
+            Return GetSetting(Of Boolean)(control, "NeverResize")
+        End Function
+
+        Public Sub SetNeverResize(ByVal control As Windows.Forms.Control, ByVal value As Boolean)
+            _values(control.Name & ".NeverResize") = value
+        End Sub
+
+        Public Function GetCanBeNegative(ByVal control As Windows.Forms.Control) As Boolean
+            Return GetSetting(Of Boolean)(control, "CanBeNegative")
+        End Function
+
+        Public Sub SetCanBeNegative(ByVal control As Windows.Forms.Control, ByVal value As Boolean)
+            _values(control.Name & ".CanBeNegative") = value
+        End Sub
+
+        Public Function GetIntegerLength(ByVal control As Windows.Forms.Control) As Byte
+            Return GetSetting(Of Byte)(control, "IntegerLength")
+        End Function
+
+        Public Sub SetIntegerLength(ByVal control As Windows.Forms.Control, ByVal value As Byte)
+            _values(control.Name & ".IntegerLength") = value
+        End Sub
+
+        Public Function GetValueType(ByVal control As Windows.Forms.Control) As AcceptedType
+            Return GetSetting(Of AcceptedType)(control, "ValueType")
+        End Function
+
+        Public Sub SetValueType(ByVal control As Windows.Forms.Control, ByVal value As AcceptedType)
+            _values(control.Name & ".ValueType") = value
+        End Sub
+    End Class
+End Namespace
