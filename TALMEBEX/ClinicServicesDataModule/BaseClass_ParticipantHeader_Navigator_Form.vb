@@ -153,9 +153,11 @@ Namespace TALMEBEX.ClinicServicesDataModule
             BindParticipantData()
         End Sub
 
+        ''' <summary>The family was saved and loaded again: editing is over, bind to the saved family.</summary>
         <EventSubscription("FamilySaved", Thread:=ThreadOption.UserInterface)>
         Public Sub OnFamilySaved(ByVal sender As Object, ByVal e As EventArgs)
             _enableValidate = False
+            BindParticipantData()
         End Sub
 
         Protected MustOverride Sub ParticipantHeaderCurrentChanged()

@@ -65,15 +65,6 @@ Namespace TALMEBEX.ClinicServer
             Next
             data.Families(index) = family
             Write("ClinicData", data).Save(Path)
-            For Each record As TrackableEntity In Records(family)
-                record.MarkSaved()
-            Next
-            For Each pregnancy As cPregnancy In Records(family).OfType(Of cPregnancy)()
-                pregnancy.cBFPCContactDeletedList.Clear()
-                For Each contact As cBFPCContact In pregnancy.cBFPCContactList
-                    contact.cBFPCDocumentationDeletedList.Clear()
-                Next
-            Next
         End Sub
 
         Private Shared Function Required(ByVal data As ClinicData, ByVal field As String) As String

@@ -165,8 +165,10 @@ Namespace TALMEBEX.ClinicServicesDataModule.Services
             End Get
         End Property
 
+        ''' <summary>Stores the family, then loads it again as stored.</summary>
         Public Sub SaveBenefitFamily() Implements IClinicServicesDataModuleService.SaveBenefitFamily
             _store.SaveFamily(_family, _loginService.GetUserApplicationSetting().UserName)
+            RefreshBenefitFamily()
         End Sub
 
         ''' <summary>Loads the family as stored; the current participant stays the one with the same ID.</summary>

@@ -365,7 +365,7 @@ Namespace TALMEBEX.ClinicServicesDataModule.Interface.Services
         ReadOnly Property BenefitFamily As BusinessEntities.cBenefitFamily
         Property CurrentParticipant As BusinessEntities.cParticipant
         ReadOnly Property CurrentFamilyMember As BusinessEntities.cFamilyMember
-        ''' <summary>Stores the family; throws with the reason when the store refuses it.</summary>
+        ''' <summary>Stores the family and loads it again as stored; throws with the reason when the store refuses it.</summary>
         Sub SaveBenefitFamily()
         ''' <summary>Loads the family again as stored.</summary>
         Sub RefreshBenefitFamily()

@@ -5,10 +5,11 @@ Namespace TALMEBEX.Infrastructure.Control
     End Enum
 
     ''' <summary>
-    ''' A BindingSource that works out the list of a DataSource and DataMember pair itself: the member's
-    ''' value on the current item of a parent source, or an empty list of the member's type while there
-    ''' is none. Mono's own handling lists the wrong items while a parent is being rebound, and clears a
-    ''' member set on a type. Current is Nothing while the position is outside the list.
+    ''' A BindingSource that behaves on Mono as on .NET. It works out the list of a DataSource and
+    ''' DataMember pair itself: the member's value on the current item of a parent source, or an empty
+    ''' list of the member's type while there is none (Mono lists the wrong items while a parent is being
+    ''' rebound, and clears a member set on a type); a new list starts at its first item. Current is
+    ''' Nothing while the position is outside the list, and AddNew makes the new item current.
     ''' </summary>
     Public Class WICBindingSource : Inherits BindingSource
         Private _source As Object
@@ -52,6 +53,13 @@ Namespace TALMEBEX.Infrastructure.Control
             End Set
         End Property
 
+        ''' <summary>The added item becomes the current one, as on .NET.</summary>
+        Public Overrides Function AddNew() As Object
+            Dim item As Object = MyBase.AddNew()
+            Position = IndexOf(item)
+            Return item
+        End Function
+
         Private ReadOnly Property ListSource As Object
             Get
                 Return MyBase.DataSource
@@ -67,7 +75,9 @@ Namespace TALMEBEX.Infrastructure.Control
                 Dim item As Object = If(parent Is Nothing, Nothing, parent.Current)
                 list = If(item Is Nothing, Activator.CreateInstance(props(_member).PropertyType), props(_member).GetValue(item))
             End If
-            If list IsNot MyBase.DataSource Then MyBase.DataSource = list
+            If list Is MyBase.DataSource Then Return
+            MyBase.DataSource = list
+            If Count > 0 Then Position = 0
         End Sub
     End Class
 
@@ -87,8 +97,23 @@ Namespace TALMEBEX.Infrastructure.Control
         Private _myActiveList As Object
         Private _readOnly As Boolean
 
+        Private ReadOnly _bindings As New List(Of Binding)
+
         Public Property AllowNull As Boolean
         Public Property Type As AcceptedType
+
+        Public Sub New()
+            AddHandler DataBindings.CollectionChanged, AddressOf BindingsChanged
+        End Sub
+
+        ''' <summary>Mono leaves a removed binding listening to the control: it must no longer write to its source.</summary>
+        Private Sub BindingsChanged(ByVal sender As Object, ByVal e As CollectionChangeEventArgs)
+            For Each removed As Binding In _bindings.Except(DataBindings.Cast(Of Binding)()).ToList()
+                removed.DataSourceUpdateMode = DataSourceUpdateMode.Never
+                _bindings.Remove(removed)
+            Next
+            _bindings.AddRange(DataBindings.Cast(Of Binding)().Except(_bindings).ToList())
+        End Sub
 
         Public Property MyList As Object
             Get
@@ -122,12 +147,6 @@ Namespace TALMEBEX.Infrastructure.Control
         End Property
 
         ''' <summary>Swaps the list without writing to the bound source, then shows the bound value again.</summary>
-        Private ReadOnly Property ListSource As Object
-            Get
-                Return MyBase.DataSource
-            End Get
-        End Property
-
         Private Sub ShowList()
             Dim list As Object = If(_readOnly OrElse _myActiveList Is Nothing, _myList, _myActiveList)
             If list Is DataSource Then Return
