@@ -50,19 +50,26 @@ Public Class JobTests : Inherits ProgramTest
     End Sub
 
     <Fact>
-    Public Sub AddCreatesAnEditableContactWithTheFamilyCounselorFromActiveLists()
-        Dim window As MainWindow = Open()
-        Dim panel = window.Panel
+    Public Sub AddMakesANewEditableContactWithTheFamilyCounselorFromActiveLists()
+        Dim panel = Open().Panel
         Dim pregnancy As cPregnancy = Member(Of BindingSource)(panel, "bsPregnancy").Current
-        Press(Member(Of NavigatorUserControl)(panel, "baseNavigatorUserControl"), "Add")
-        Dim added As cBFPCContact = pregnancy.cBFPCContactList.Single(Function(c) c.isNew)
+        Dim contacts = Member(Of NavigatorUserControl)(panel, "baseNavigatorUserControl")
+        Press(contacts, "Add")
+        Dim added As cBFPCContact = panel.CurrentBFPC
+        Assert.True(added.isNew)
+        Assert.Same(added, pregnancy.cBFPCContactList.Last())
         Assert.Equal(pregnancy.ID, added.Preg_ID)
         Assert.Equal(New Guid("bbbbbbbb-0000-0000-0000-000000000001"), added.BFPC_ID)
         Dim counselors = Member(Of WICComboBox)(panel, "cboPeerCounselor")
         Assert.False(counselors.ReadOnly)
+        Assert.Equal("Maria Lopez", counselors.Text)
         Assert.Equal({"Maria Lopez"}, Shown(counselors))
         Assert.Equal({"No Answer", "Clinic Visit", "Home Visit", "Hospital Visit", "Telephone Support", "Peer Support Group", "Mailing", "Class Support"},
                      Shown(Member(Of WICComboBox)(panel, "cboContactType")))
+        Assert.Equal({"Benefits of breastfeeding", "Getting started in the hospital", "Family support"}, Shown(Member(Of WICCheckedListBox)(panel, "chklstPrenatal")))
+        Assert.Equal(4, Shown(Member(Of WICCheckedListBox)(panel, "chklstPostPartum")).Length)
+        Assert.Empty(Checked(Member(Of WICCheckedListBox)(panel, "chklstPostPartum")))
+        Assert.False(Member(Of WICCheckedListBox)(panel, "chklstPrenatal").ReadOnly)
     End Sub
 
     <Fact>
@@ -121,6 +128,7 @@ Public Class JobTests : Inherits ProgramTest
         Assert.Equal(3, contact.Descendants("cBFPCDocumentation").Count())
         Assert.Equal(Date.Today.AddDays(14), DateTimeOffset.Parse(contact.Parent.Parent.@BFPCNextContactDt).Date)
         Assert.Equal(NewestContact, panel.CurrentBFPC.ID)
+        Assert.Equal(Date.Today.ToString("MM/dd/yyyy"), Member(Of Label)(panel, "lblmodifiedDate").Text)
         Assert.True(Member(Of WICComboBox)(panel, "cboContactType").ReadOnly)
         Assert.True(Member(Of WICCheckedListBox)(panel, "chklstPostPartum").ReadOnly)
         Assert.Empty(Errors(window))

@@ -11,19 +11,6 @@ Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
 ''' </summary>
 Public Class PendingTests : Inherits ProgramTest
 
-    ''' <summary>Job 3: the added contact becomes current, with the family's counselor and the active topics.</summary>
-    <Fact>
-    Public Sub AddMakesTheNewContactCurrent()
-        Dim panel = Open().Panel
-        Dim contacts = Member(Of NavigatorUserControl)(panel, "baseNavigatorUserControl")
-        Press(contacts, "Add")
-        Assert.True(panel.CurrentBFPC.isNew)
-        Assert.Equal(3, Member(Of BindingSource)(panel, "bsBFPCContact").Position)
-        Assert.Equal("Maria Lopez", Member(Of WICComboBox)(panel, "cboPeerCounselor").Text)
-        Assert.Empty(Checked(Member(Of WICCheckedListBox)(panel, "chklstPostPartum")))
-        Assert.Equal({"Benefits of breastfeeding", "Getting started in the hospital", "Family support"}, Shown(Member(Of WICCheckedListBox)(panel, "chklstPrenatal")))
-    End Sub
-
     ''' <summary>Job 2: moving to another pregnancy while a later contact of this one is current.</summary>
     <Fact>
     Public Sub MovingToAnotherPregnancyFromALaterContact()
@@ -31,16 +18,6 @@ Public Class PendingTests : Inherits ProgramTest
         Press(Member(Of NavigatorUserControl)(panel, "baseNavigatorUserControl"), ">")
         Press(Member(Of NavigatorUserControl)(panel, "baseNavigatorPreg"), ">")
         Assert.Equal("05/01/2022", Member(Of WICDateTimePicker)(panel, "dtmContactDate").Value.ToString("MM/dd/yyyy"))
-    End Sub
-
-    ''' <summary>Job 6: after a save the panel shows the saved contact's modified date.</summary>
-    <Fact>
-    Public Sub SaveShowsTheNewModifiedDate()
-        Dim window As MainWindow = Open()
-        Press(Member(Of NavigatorUserControl)(window.Panel, "baseNavigatorUserControl"), "Edit")
-        Type(Member(Of TextBox)(window.Panel, "txtNotes"), "Called back.")
-        Press(window.Commands, "Save")
-        Assert.Equal(Date.Today.ToString("MM/dd/yyyy"), Member(Of Label)(window.Panel, "lblmodifiedDate").Text)
     End Sub
 
     ''' <summary>Job 10: entering a BF PC exit date updates the family alerts.</summary>

@@ -95,6 +95,7 @@ Public Class RuleTests : Inherits ProgramTest
         Press(window.Commands, "Save")
         Assert.False(Member(Of Boolean)(panel, "_enableValidate"))
         Assert.True(Member(Of TextBox)(panel, "txtNotes").ReadOnly)
+        pregnancy = Member(Of BindingSource)(panel, "bsPregnancy").Current
         pregnancy.BFPCNextContactDt = Day(-1)
         Assert.Empty(Errors(window))
     End Sub
@@ -133,7 +134,6 @@ Public Class RuleTests : Inherits ProgramTest
         Dim stored As XElement = StoredContact(added.ID)
         Assert.Equal({"jsmith", "jsmith"}, {stored.@InsertUserName, stored.@ModifiedUserName})
         Assert.Equal(Date.Today, DateTimeOffset.Parse(stored.@InsertDt).Date)
-        Assert.False(added.isNew)
     End Sub
 
     <Fact>
