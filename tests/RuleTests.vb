@@ -149,6 +149,15 @@ Public Class RuleTests : Inherits ProgramTest
         Assert.Equal({True, False, False}, Buttons(window.Panel))
     End Sub
 
+    <Theory>
+    <InlineData("P", True)>
+    <InlineData("N", True)>
+    <InlineData("C", False)>
+    Public Sub OnlyWomenMayHaveContactsAdded(ByVal participantType As String, ByVal canAdd As Boolean)
+        Dim panel = Open(edit:=Sub(data) data.Descendants("CurrentParticipantType").First().@ParticipantTypeCD = participantType).Panel
+        Assert.Equal(canAdd, Buttons(panel)(0))
+    End Sub
+
     <Fact>
     Public Sub EditAndDeleteAreRefusedPastTheUnitsEditDays()
         Dim window As MainWindow = Open()
