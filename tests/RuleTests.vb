@@ -88,6 +88,7 @@ Public Class RuleTests : Inherits ProgramTest
         Press(Member(Of NavigatorUserControl)(panel, "baseNavigatorUserControl"), "Edit")
         Assert.True(Member(Of Boolean)(panel, "_enableValidate"))
         Assert.Equal({"BF PC Next Contact Date cannot be earlier than today."}, Errors(window))
+        Assert.False(CanPress(Member(Of NavigatorUserControl)(panel, "baseNavigatorUserControl"), ">"))
         Assert.Equal({False, False, True}, Buttons(panel))
         Assert.False(Member(Of TextBox)(panel, "txtNotes").ReadOnly)
         pregnancy.BFPCNextContactDt = Day(0)
@@ -101,7 +102,7 @@ Public Class RuleTests : Inherits ProgramTest
     End Sub
 
     <Fact>
-    Public Sub ARefusedSaveLeavesTheFileAndKeepsThePanelEditable()
+    Public Sub ARefusedSaveLeavesTheFileAndKeepsThePanelEditableUntilASaveSucceeds()
         Dim window As MainWindow = Open()
         Dim before As String = IO.File.ReadAllText(DataPath)
         Press(Member(Of NavigatorUserControl)(window.Panel, "baseNavigatorUserControl"), "Add")
@@ -110,6 +111,11 @@ Public Class RuleTests : Inherits ProgramTest
         Assert.Equal({"Type of Contact is required."}, Errors(window))
         Assert.False(Member(Of WICComboBox)(window.Panel, "cboContactType").ReadOnly)
         Assert.True(Member(Of Boolean)(window.Panel, "_enableValidate"))
+        Choose(Member(Of WICComboBox)(window.Panel, "cboContactType"), "MAIL")
+        Press(window.Commands, "Save")
+        Assert.Equal("MAIL", StoredContact(window.Panel.CurrentBFPC.ID).@ContactTypeCd)
+        Assert.Empty(Errors(window))
+        Assert.True(Member(Of WICComboBox)(window.Panel, "cboContactType").ReadOnly)
     End Sub
 
     <Fact>
