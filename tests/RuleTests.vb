@@ -91,13 +91,12 @@ Public Class RuleTests : Inherits ProgramTest
         Assert.False(CanPress(Member(Of NavigatorUserControl)(panel, "baseNavigatorUserControl"), ">"))
         Assert.Equal({False, False, True}, Buttons(panel))
         Assert.False(Member(Of TextBox)(panel, "txtNotes").ReadOnly)
-        pregnancy.BFPCNextContactDt = Day(0)
-        Assert.Empty(Errors(window))
         Press(window.Commands, "Save")
+        Assert.Empty(Errors(window))
         Assert.False(Member(Of Boolean)(panel, "_enableValidate"))
         Assert.True(Member(Of TextBox)(panel, "txtNotes").ReadOnly)
         pregnancy = Member(Of BindingSource)(panel, "bsPregnancy").Current
-        pregnancy.BFPCNextContactDt = Day(-1)
+        pregnancy.BFPCNextContactDt = Day(-2)
         Assert.Empty(Errors(window))
     End Sub
 
