@@ -1176,7 +1176,6 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                     Next
                     line = New PrintSystemHelper.PrintLine
                     line.Add(New PrintSystemHelper.PrintObject("BF Equipment:", fonts, Brushes.Black, (leftMargin)))
-                    lines.Add(line)
                     If arrBF.Count > 0 Then
 
                         For Each str As String In PrintSystemHelper.SplitStringByLengthAndCRLF(ArrayListToString(arrBF, ", "), strLen)

@@ -54,18 +54,20 @@ Namespace TALMEBEX.BFPCController.Services
 End Namespace
 
 Namespace TALMEBEX.CodeController.Services
+    ''' <summary>Code lists are read once and kept, as code tables are cached on the client.</summary>
     Public Class CodeService : Implements ICodeService
-        Private ReadOnly _store As ClinicStore
+        Private ReadOnly _codeTypes As ClientList(Of cCodeType)
 
         Public Sub New(ByVal store As ClinicStore)
-            _store = store
+            _codeTypes = store.Load().CodeTypes
         End Sub
 
         Public Function GetCodeList(ByVal codeTypeId As Integer, ByVal includeInactive As Boolean) As cCodeType Implements ICodeService.GetCodeList
-            Dim codeType As cCodeType = _store.Load().CodeTypes.First(Function(c) c.ID = codeTypeId)
-            Dim inactive As List(Of cCode) = codeType.cCodeList.Where(Function(c) c.Status <> "A").ToList()
-            If Not includeInactive Then inactive.ForEach(Sub(c) codeType.cCodeList.Remove(c))
-            Return codeType
+            Dim codeType As cCodeType = _codeTypes.First(Function(c) c.ID = codeTypeId)
+            If includeInactive Then Return codeType
+            Dim active As New cCodeType With {.ID = codeTypeId}
+            active.cCodeList.AddRange(codeType.cCodeList.Where(Function(c) c.Status = "A"))
+            Return active
         End Function
     End Class
 End Namespace

@@ -7,6 +7,7 @@ Namespace TALMEBEX.Infrastructure.Layout
         Protected WithEvents barBaseStatus As New StatusStrip
 
         Public Sub New()
+            Font = New Font("Tahoma", 8)
             Controls.AddRange(New Windows.Forms.Control() {lblModifiedUser, lblModifiedDate, barBaseStatus})
         End Sub
     End Class
