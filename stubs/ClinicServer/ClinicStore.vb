@@ -86,8 +86,10 @@ Namespace TALMEBEX.ClinicServer
             Next
         End Function
 
+        ''' <summary>The properties kept in the file: the public read-write ones, but for plain objects and those marked XmlIgnore.</summary>
         Private Shared Function Stored(ByVal type As Type) As IEnumerable(Of PropertyInfo)
-            Return type.GetProperties().Where(Function(p) p.GetSetMethod() IsNot Nothing AndAlso p.GetIndexParameters().Length = 0 AndAlso p.PropertyType IsNot GetType(Object))
+            Return type.GetProperties().Where(Function(p) p.GetSetMethod() IsNot Nothing AndAlso p.GetIndexParameters().Length = 0 AndAlso
+                p.PropertyType IsNot GetType(Object) AndAlso Not p.IsDefined(GetType(Xml.Serialization.XmlIgnoreAttribute), True))
         End Function
 
         Private Shared Function IsValue(ByVal type As Type) As Boolean

@@ -355,6 +355,9 @@ Namespace TALMEBEX.ClinicServicesDataModule.Interface.BusinessEntities
 
         Public Property BFPCC_ID As Guid
         Public Property BFPCT_ID As Guid
+
+        ''' <summary>The topic's name, shown on the panel; not stored.</summary>
+        <Xml.Serialization.XmlIgnore()>
         Public Property NameOfDoc As String
     End Class
 End Namespace

@@ -35,10 +35,16 @@ Namespace TALMEBEX.Infrastructure.Control
             End Get
             Set(ByVal value As Object)
                 Dim parent As BindingSource = TryCast(_source, BindingSource)
-                If parent IsNot Nothing Then RemoveHandler parent.CurrentChanged, AddressOf ShowList
+                If parent IsNot Nothing Then
+                    RemoveHandler parent.CurrentChanged, AddressOf ShowList
+                    RemoveHandler parent.ListChanged, AddressOf ShowList
+                End If
                 _source = value
                 parent = TryCast(value, BindingSource)
-                If parent IsNot Nothing Then AddHandler parent.CurrentChanged, AddressOf ShowList
+                If parent IsNot Nothing Then
+                    AddHandler parent.CurrentChanged, AddressOf ShowList
+                    AddHandler parent.ListChanged, AddressOf ShowList
+                End If
                 ShowList()
             End Set
         End Property
