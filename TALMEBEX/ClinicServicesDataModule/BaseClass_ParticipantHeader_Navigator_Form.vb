@@ -147,15 +147,10 @@ Namespace TALMEBEX.ClinicServicesDataModule
             Return If(value.HasValue, value.Value.ToString("MM/dd/yyyy"), String.Empty)
         End Function
 
-        ''' <summary>The program reloaded the family: bind to its participants again.</summary>
-        <EventSubscription("RefreshFamily", Thread:=ThreadOption.UserInterface)>
-        Public Sub OnFamilyRefreshed(ByVal sender As Object, ByVal e As EventArgs)
-            BindParticipantData()
-        End Sub
-
-        ''' <summary>The family was saved and loaded again: editing is over, bind to the saved family.</summary>
+        ''' <summary>The family was saved, or the program reloaded it: editing is over, bind to the family as stored.</summary>
         <EventSubscription("FamilySaved", Thread:=ThreadOption.UserInterface)>
-        Public Sub OnFamilySaved(ByVal sender As Object, ByVal e As EventArgs)
+        <EventSubscription("RefreshFamily", Thread:=ThreadOption.UserInterface)>
+        Public Sub OnFamilyReloaded(ByVal sender As Object, ByVal e As EventArgs)
             _enableValidate = False
             BindParticipantData()
         End Sub

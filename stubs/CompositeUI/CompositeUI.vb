@@ -150,7 +150,7 @@ Namespace Microsoft.Practices.CompositeUI.EventBroker
         End Sub
     End Class
 
-    <AttributeUsage(AttributeTargets.Method)>
+    <AttributeUsage(AttributeTargets.Method, AllowMultiple:=True)>
     Public Class EventSubscriptionAttribute : Inherits Attribute
         Public ReadOnly Property Topic As String
         Public Property Thread As ThreadOption

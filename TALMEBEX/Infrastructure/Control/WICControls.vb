@@ -9,7 +9,8 @@ Namespace TALMEBEX.Infrastructure.Control
     ''' DataMember pair itself: the member's value on the current item of a parent source, or an empty
     ''' list of the member's type while there is none (Mono lists the wrong items while a parent is being
     ''' rebound, and clears a member set on a type); a new list starts at its first item. Current is
-    ''' Nothing while the position is outside the list, and AddNew makes the new item current.
+    ''' Nothing while the position is outside the list, AddNew makes the new item current, and the bound
+    ''' controls show the current item's values, Nothing included, also after the list is reset.
     ''' </summary>
     Public Class WICBindingSource : Inherits BindingSource
         Private _source As Object
@@ -58,6 +59,34 @@ Namespace TALMEBEX.Infrastructure.Control
                 ShowList()
             End Set
         End Property
+
+        ''' <summary>A reset list, as one that was sorted, shows its current item again in the bound controls.</summary>
+        Protected Overrides Sub OnListChanged(ByVal e As ListChangedEventArgs)
+            MyBase.OnListChanged(e)
+            If e.ListChangedType = ListChangedType.Reset Then ShowCurrent(True)
+        End Sub
+
+        Protected Overrides Sub OnCurrentChanged(ByVal e As EventArgs)
+            MyBase.OnCurrentChanged(e)
+            ShowCurrent(False)
+        End Sub
+
+        ''' <summary>
+        ''' Shows the current item's values in the bound controls (all of them, or only those that are
+        ''' Nothing, which Mono leaves showing the previous item's value).
+        ''' </summary>
+        Private Sub ShowCurrent(ByVal all As Boolean)
+            If CurrencyManager Is Nothing OrElse Current Is Nothing Then Return
+            Dim props As PropertyDescriptorCollection = CurrencyManager.GetItemProperties()
+            For Each b As Binding In CurrencyManager.Bindings
+                Dim prop As PropertyDescriptor = props.Find(b.BindingMemberInfo.BindingField, True)
+                If prop IsNot Nothing AndAlso prop.GetValue(Current) Is Nothing Then
+                    TypeDescriptor.GetProperties(b.Control).Find(b.PropertyName, True).SetValue(b.Control, Nothing)
+                ElseIf all Then
+                    b.ReadValue()
+                End If
+            Next
+        End Sub
 
         ''' <summary>The added item becomes the current one, as on .NET.</summary>
         Public Overrides Function AddNew() As Object
