@@ -81,7 +81,11 @@ Namespace TALMEBEX.Infrastructure.Control
             For Each b As Binding In CurrencyManager.Bindings
                 Dim prop As PropertyDescriptor = props.Find(b.BindingMemberInfo.BindingField, True)
                 If prop IsNot Nothing AndAlso prop.GetValue(Current) Is Nothing Then
-                    TypeDescriptor.GetProperties(b.Control).Find(b.PropertyName, True).SetValue(b.Control, Nothing)
+                    If TypeOf b.Control Is ListControl Then
+                        CType(b.Control, ListControl).SelectedIndex = -1
+                    Else
+                        TypeDescriptor.GetProperties(b.Control).Find(b.PropertyName, True).SetValue(b.Control, Nothing)
+                    End If
                 ElseIf all Then
                     b.ReadValue()
                 End If

@@ -50,6 +50,25 @@ Namespace TALMEBEX.Infrastructure.Control
             End Set
         End Property
 
+        ''' <summary>An empty color keeps the calendar's own, as on .NET; Mono would draw with it.</summary>
+        Public Shadows Property CalendarForeColor As Color
+            Get
+                Return MyBase.CalendarForeColor
+            End Get
+            Set(ByVal value As Color)
+                If Not value.IsEmpty Then MyBase.CalendarForeColor = value
+            End Set
+        End Property
+
+        Public Shadows Property CalendarMonthBackground As Color
+            Get
+                Return MyBase.CalendarMonthBackground
+            End Get
+            Set(ByVal value As Color)
+                If Not value.IsEmpty Then MyBase.CalendarMonthBackground = value
+            End Set
+        End Property
+
         Public Property [ReadOnly] As Boolean
             Get
                 Return _readOnly

@@ -15,11 +15,12 @@ Namespace TALMEBEX.Infrastructure.Interface
         Public Overridable Sub OnViewReady()
         End Sub
 
-        ''' <summary>Takes the view out of the WorkItem and closes it.</summary>
+        ''' <summary>Takes the view out of the WorkItem, closes it and disposes it (Mono keeps a closed child form).</summary>
         Public Sub CloseView()
             WorkItem.SmartParts.Remove(View)
             WorkItem.Items.Remove(View)
             CType(CObj(View), Form).Close()
+            CType(CObj(View), Form).Dispose()
         End Sub
 
         ''' <summary>The presenter leaves the WorkItem, so it no longer receives events.</summary>
