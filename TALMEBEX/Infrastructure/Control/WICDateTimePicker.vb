@@ -2,8 +2,8 @@ Namespace TALMEBEX.Infrastructure.Control
 
     ''' <summary>
     ''' A date picker that can be blank (CanBeNull) and binds as Offset or NullableOffset. Its bindings
-    ''' use DataSourceUpdateMode.Never, so when the user enters a valid date it writes the date back to
-    ''' its binding itself and raises ValidDateEntered.
+    ''' use DataSourceUpdateMode.Never, so when the user enters a valid date it raises ValidDateEntered,
+    ''' then writes the date back to its binding itself.
     ''' </summary>
     Public Class WICDateTimePicker : Inherits DateTimePicker
 
@@ -134,8 +134,8 @@ Namespace TALMEBEX.Infrastructure.Control
             If _settingValue OrElse _readOnly Then Return
             _isNull = False
             MyBase.CustomFormat = _customFormat
-            WriteBack()
             RaiseEvent ValidDateEntered(Me, EventArgs.Empty)
+            WriteBack()
         End Sub
 
         ''' <summary>Delete or Backspace blanks a picker that can be blank.</summary>
