@@ -60,10 +60,14 @@ Namespace TALMEBEX.Infrastructure.Control
             End Set
         End Property
 
-        ''' <summary>A reset list, as one that was sorted, shows its current item again in the bound controls.</summary>
+        ''' <summary>
+        ''' A reset list, as one that was sorted, shows its current item again in the bound controls; a
+        ''' change of the current item raises CurrentItemChanged, which Mono raises only while editing.
+        ''' </summary>
         Protected Overrides Sub OnListChanged(ByVal e As ListChangedEventArgs)
             MyBase.OnListChanged(e)
             If e.ListChangedType = ListChangedType.Reset Then ShowCurrent(True)
+            If e.ListChangedType = ListChangedType.ItemChanged AndAlso e.NewIndex = Position Then OnCurrentItemChanged(EventArgs.Empty)
         End Sub
 
         Protected Overrides Sub OnCurrentChanged(ByVal e As EventArgs)
@@ -115,6 +119,8 @@ Namespace TALMEBEX.Infrastructure.Control
                 list = If(item Is Nothing, Activator.CreateInstance(props(_member).PropertyType), props(_member).GetValue(item))
             End If
             If list Is MyBase.DataSource Then Return
+            ' Mono reads the bound values at the old position before it moves into the new list's range.
+            If TypeOf list Is IList AndAlso Position >= CType(list, IList).Count Then Position = 0
             MyBase.DataSource = list
             If Count > 0 Then Position = 0
         End Sub
