@@ -129,7 +129,7 @@ Namespace TALMEBEX.ClinicServer
             Dim element As New XElement(name)
             For Each prop As PropertyInfo In Stored(obj.GetType())
                 Dim value As Object = prop.GetValue(obj, Nothing)
-                If value Is Nothing Then Continue For
+                If value Is Nothing OrElse (prop.PropertyType.IsValueType AndAlso value.Equals(Activator.CreateInstance(prop.PropertyType))) Then Continue For
                 If IsValue(prop.PropertyType) Then
                     element.SetAttributeValue(prop.Name, Format(value))
                 ElseIf TypeOf value Is IList Then
