@@ -86,8 +86,10 @@ Namespace TALMEBEX.ClinicServer
             Next
         End Function
 
+        ''' <summary>The properties kept in the file: the public read-write ones, but for plain objects and those marked XmlIgnore.</summary>
         Private Shared Function Stored(ByVal type As Type) As IEnumerable(Of PropertyInfo)
-            Return type.GetProperties().Where(Function(p) p.GetSetMethod() IsNot Nothing AndAlso p.GetIndexParameters().Length = 0 AndAlso p.PropertyType IsNot GetType(Object))
+            Return type.GetProperties().Where(Function(p) p.GetSetMethod() IsNot Nothing AndAlso p.GetIndexParameters().Length = 0 AndAlso
+                p.PropertyType IsNot GetType(Object) AndAlso Not p.IsDefined(GetType(Xml.Serialization.XmlIgnoreAttribute), True))
         End Function
 
         Private Shared Function IsValue(ByVal type As Type) As Boolean
@@ -127,7 +129,7 @@ Namespace TALMEBEX.ClinicServer
             Dim element As New XElement(name)
             For Each prop As PropertyInfo In Stored(obj.GetType())
                 Dim value As Object = prop.GetValue(obj, Nothing)
-                If value Is Nothing Then Continue For
+                If value Is Nothing OrElse (prop.PropertyType.IsValueType AndAlso value.Equals(Activator.CreateInstance(prop.PropertyType))) Then Continue For
                 If IsValue(prop.PropertyType) Then
                     element.SetAttributeValue(prop.Name, Format(value))
                 ElseIf TypeOf value Is IList Then

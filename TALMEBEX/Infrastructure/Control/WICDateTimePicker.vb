@@ -2,8 +2,8 @@ Namespace TALMEBEX.Infrastructure.Control
 
     ''' <summary>
     ''' A date picker that can be blank (CanBeNull) and binds as Offset or NullableOffset. Its bindings
-    ''' use DataSourceUpdateMode.Never, so when the user enters a valid date it writes the date back to
-    ''' its binding itself and raises ValidDateEntered.
+    ''' use DataSourceUpdateMode.Never, so when the user enters a valid date it raises ValidDateEntered,
+    ''' then writes the date back to its binding itself.
     ''' </summary>
     Public Class WICDateTimePicker : Inherits DateTimePicker
 
@@ -47,6 +47,25 @@ Namespace TALMEBEX.Infrastructure.Control
             Set(ByVal value As String)
                 _customFormat = value
                 If Not _isNull Then MyBase.CustomFormat = value
+            End Set
+        End Property
+
+        ''' <summary>An empty color keeps the calendar's own, as on .NET; Mono would draw with it.</summary>
+        Public Shadows Property CalendarForeColor As Color
+            Get
+                Return MyBase.CalendarForeColor
+            End Get
+            Set(ByVal value As Color)
+                If Not value.IsEmpty Then MyBase.CalendarForeColor = value
+            End Set
+        End Property
+
+        Public Shadows Property CalendarMonthBackground As Color
+            Get
+                Return MyBase.CalendarMonthBackground
+            End Get
+            Set(ByVal value As Color)
+                If Not value.IsEmpty Then MyBase.CalendarMonthBackground = value
             End Set
         End Property
 
@@ -115,8 +134,8 @@ Namespace TALMEBEX.Infrastructure.Control
             If _settingValue OrElse _readOnly Then Return
             _isNull = False
             MyBase.CustomFormat = _customFormat
-            WriteBack()
             RaiseEvent ValidDateEntered(Me, EventArgs.Empty)
+            WriteBack()
         End Sub
 
         ''' <summary>Delete or Backspace blanks a picker that can be blank.</summary>
