@@ -37,7 +37,6 @@ Public Class JobTests : Inherits ProgramTest
         Assert.Equal("Telephone Support", Member(Of WICComboBox)(panel, "cboContactType").Text)
         Assert.Equal({"Milk supply"}, Checked(Member(Of WICCheckedListBox)(panel, "chklstPostPartum")))
         Assert.Equal("Follow-up call after delivery.", Member(Of TextBox)(panel, "txtNotes").Text)
-        Press(contacts, "|<")
         Press(Member(Of NavigatorUserControl)(panel, "baseNavigatorPreg"), ">")
         Assert.Equal("05/01/2022", Member(Of WICDateTimePicker)(panel, "dtmContactDate").Value.ToString("MM/dd/yyyy"))
         Assert.Equal("Peer Support Group", Member(Of WICComboBox)(panel, "cboContactType").Text)
@@ -189,6 +188,9 @@ Public Class JobTests : Inherits ProgramTest
         Press(Member(Of NavigatorUserControl)(window.Panel, "baseNavigatorUserControl"), "Edit")
         Tick(Member(Of WICCheckedListBox)(window.Panel, "chklstPostPartum"), "Milk supply", True)
         Assert.StartsWith("Family alerts updated: BreadfeedingPeerCounseling", window.AlertLine.Text)
+        window.AlertLine.Text = ""
+        Enter(Member(Of WICDateTimePicker)(window.Panel, "dtmProgramExitDate"), Date.Today)
+        Assert.StartsWith("Family alerts updated: BreadfeedingPeerCounseling", window.AlertLine.Text)
     End Sub
 
     <Fact>
@@ -242,11 +244,23 @@ Public Class JobTests : Inherits ProgramTest
         Dim lines As String()() = pages.SelectMany(Function(p) p.Lines).Select(Function(l) l.Items.Where(Function(i) Not i.IsLine).Select(Function(i) i.Text).ToArray()).ToArray()
         Assert.Equal({"Name: ", "Ana Maria Garcia", "Category: ", "Breastfeeding"}, lines(1))
         Assert.Equal({"Infant's Name:", "Lucia Garcia", "DOB:", "03/20/2026"}, lines.First(Function(l) l.Length > 0 AndAlso l(0) = "Infant's Name:"))
+        Assert.Equal({"BF Equipment:", "03/25/2026 - Double electric breast pump, PIS-20931, 03/25/2026 - Milk"}, lines.Single(Function(l) l.Contains("BF Equipment:")))
         Assert.Equal({"11/20/2026 Maria Lopez", "04/02/2026 Maria Lopez", "10/05/2025 Kim Nguyen"},
                      lines.Where(Function(l) l.Length > 0 AndAlso l(0) = "Contact Date:").Select(Function(l) l(1) & " " & l(3)).ToArray())
         Dim presenter As Object = Member(Of Object)(summary, "_presenter")
         Assert.Equal(New Size(75, 75), CType(presenter.HeaderImage, Image).Size)
         Assert.Equal(New Size(200, 50), CType(presenter.FooterImage, Image).Size)
+    End Sub
+
+    <Fact>
+    Public Sub PrintVisitFormPrintsAsManyPagesAsItsFooterCounts()
+        Dim summary = OpenSummary(Open())
+        Dim preview As New PreviewPrintController
+        Dim document = Member(Of PrintDocument)(summary, "pdvisit")
+        document.PrintController = preview
+        document.Print()
+        Assert.Equal(2, preview.GetPreviewPageInfo().Length)
+        Assert.Equal(2, CInt(summary.GetTotpages()))
     End Sub
 
     <Fact>
