@@ -19,4 +19,19 @@ Public Class PendingTests : Inherits ProgramTest
         Member(Of BFPCPresenter)(window.Panel, "_presenter").Validate(New cPregnancy, contact)
         Assert.Equal({"Contact Date is required."}, Errors(window))
     End Sub
+
+    ''' <summary>
+    ''' Job 15: GetTotalPages estimates the full summary's pages, contacts included. Its contact loop
+    ''' adds each contact's height but never starts a new page, so it stays at 1 however many contacts.
+    ''' </summary>
+    <Fact>
+    Public Sub GetTotalPagesCountsTheContacts()
+        Dim window As MainWindow = Open()
+        Dim pregnancy As cPregnancy = Member(Of BindingSource)(window.Panel, "bsPregnancy").Current
+        For i As Integer = 1 To 12
+            pregnancy.cBFPCContactList.Add(New cBFPCContact(True) With {.ContactDt = New Date(2025, 9, i), .ContactTypeCd = "MAIL", .Notes = "Short."})
+        Next
+        Dim summary = OpenSummary(window)
+        Assert.True(summary.GetTotalPages(pregnancy) > 1)
+    End Sub
 End Class

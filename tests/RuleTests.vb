@@ -177,6 +177,16 @@ Public Class RuleTests : Inherits ProgramTest
     End Sub
 
     <Fact>
+    Public Sub HeaderShowsAPregnantParticipantsDatesAndIndicators()
+        Dim panel = Open(100377).Panel
+        Assert.Equal({"Pregnant", "Active", "03/31/2027", "12/05/2026", "02/24/2027", ((Date.Today - New Date(2026, 5, 20)).Days \ 7).ToString()},
+                     {"lblCategoryData", "lblWICStatusData", "lblCertEndData", "lblLastFBData", "lblEDDData", "lblWeeksGestData"}.Select(Function(n) Member(Of Label)(panel, n).Text).ToArray())
+        Assert.True(Member(Of Label)(panel, "lblHighRiskInd").Visible)
+        Assert.False(Member(Of Label)(panel, "lblFMInd").Visible)
+        Assert.False(Member(Of Label)(panel, "lblBreastPumpInd").Visible)
+    End Sub
+
+    <Fact>
     Public Sub SummaryOfAPregnantParticipantShowsTheEDDAndHidesADoNotCallPhone()
         Dim summary = OpenSummary(Open(100377))
         Assert.Equal("EDD: 02/24/2027", Member(Of Label)(summary, "lblDeliveryDate").Text & Member(Of Label)(summary, "lblDeliveryDateData").Text)
