@@ -175,7 +175,6 @@ Public Class JobTests : Inherits ProgramTest
         Assert.Equal({True, True, True}, {CanPress(contacts, "Add"), CanPress(contacts, "Edit"), CanPress(contacts, "Delete")})
         Press(contacts, ">")
         Assert.Equal({True, False, False}, {CanPress(contacts, "Add"), CanPress(contacts, "Edit"), CanPress(contacts, "Delete")})
-        Press(contacts, "|<")
         Press(Member(Of NavigatorUserControl)(panel, "bngPrimary"), ">")
         Assert.Equal({False, False, False}, {CanPress(contacts, "Add"), CanPress(contacts, "Edit"), CanPress(contacts, "Delete")})
     End Sub
