@@ -37,14 +37,14 @@ Namespace TALMEBEX.Infrastructure.Control
             Set(ByVal value As Object)
                 Dim parent As BindingSource = TryCast(_source, BindingSource)
                 If parent IsNot Nothing Then
-                    RemoveHandler parent.CurrentChanged, AddressOf ShowList
-                    RemoveHandler parent.ListChanged, AddressOf ShowList
+                    RemoveHandler parent.CurrentChanged, AddressOf ParentCurrentChanged
+                    RemoveHandler parent.ListChanged, AddressOf ParentListChanged
                 End If
                 _source = value
                 parent = TryCast(value, BindingSource)
                 If parent IsNot Nothing Then
-                    AddHandler parent.CurrentChanged, AddressOf ShowList
-                    AddHandler parent.ListChanged, AddressOf ShowList
+                    AddHandler parent.CurrentChanged, AddressOf ParentCurrentChanged
+                    AddHandler parent.ListChanged, AddressOf ParentListChanged
                 End If
                 ShowList()
             End Set
@@ -108,6 +108,14 @@ Namespace TALMEBEX.Infrastructure.Control
                 Return MyBase.DataSource
             End Get
         End Property
+
+        Private Sub ParentCurrentChanged(ByVal sender As Object, ByVal e As EventArgs)
+            ShowList()
+        End Sub
+
+        Private Sub ParentListChanged(ByVal sender As Object, ByVal e As ListChangedEventArgs)
+            ShowList()
+        End Sub
 
         Private Sub ShowList()
             Dim list As Object = _source
