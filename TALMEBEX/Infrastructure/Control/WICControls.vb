@@ -10,7 +10,8 @@ Namespace TALMEBEX.Infrastructure.Control
     ''' list of the member's type while there is none (Mono lists the wrong items while a parent is being
     ''' rebound, and clears a member set on a type); a new list starts at its first item. Current is
     ''' Nothing while the position is outside the list, AddNew makes the new item current, and the bound
-    ''' controls show the current item's values, Nothing included, also after the list is reset.
+    ''' controls show the current item's values, Nothing included, also after the list is reset, and are
+    ''' cleared while the list is empty.
     ''' </summary>
     Public Class WICBindingSource : Inherits BindingSource
         Private _source As Object
@@ -77,14 +78,14 @@ Namespace TALMEBEX.Infrastructure.Control
 
         ''' <summary>
         ''' Shows the current item's values in the bound controls (all of them, or only those that are
-        ''' Nothing, which Mono leaves showing the previous item's value).
+        ''' Nothing, which Mono leaves showing the previous item's value); an empty list clears them.
         ''' </summary>
         Private Sub ShowCurrent(ByVal all As Boolean)
-            If CurrencyManager Is Nothing OrElse Current Is Nothing Then Return
+            If CurrencyManager Is Nothing OrElse (Current Is Nothing AndAlso Count > 0) Then Return
             Dim props As PropertyDescriptorCollection = CurrencyManager.GetItemProperties()
             For Each b As Binding In CurrencyManager.Bindings
                 Dim prop As PropertyDescriptor = props.Find(b.BindingMemberInfo.BindingField, True)
-                If prop IsNot Nothing AndAlso prop.GetValue(Current) Is Nothing Then
+                If prop IsNot Nothing AndAlso (Count = 0 OrElse prop.GetValue(Current) Is Nothing) Then
                     If TypeOf b.Control Is ListControl Then
                         CType(b.Control, ListControl).SelectedIndex = -1
                     Else
