@@ -162,29 +162,29 @@ Namespace Microsoft.Practices.CompositeUI.EventBroker
 
     ''' <summary>Every published event of a registered object reaches every subscriber of the same topic.</summary>
     Friend Class Broker
-        Private ReadOnly _subscribers As New List(Of KeyValuePair(Of String, KeyValuePair(Of Object, MethodInfo)))
-        Private ReadOnly _publications As New List(Of KeyValuePair(Of Object, KeyValuePair(Of EventInfo, [Delegate])))
+        Private ReadOnly _subscribers As New List(Of (Topic As String, Target As Object, Method As MethodInfo))
+        Private ReadOnly _publications As New List(Of (Source As Object, Publication As EventInfo, Handler As [Delegate]))
 
         Friend Sub Register(ByVal obj As Object)
             Const flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
             For Each method As MethodInfo In obj.GetType().GetMethods(flags)
                 For Each subscription As EventSubscriptionAttribute In method.GetCustomAttributes(GetType(EventSubscriptionAttribute), True)
-                    _subscribers.Add(New KeyValuePair(Of String, KeyValuePair(Of Object, MethodInfo))(subscription.Topic, New KeyValuePair(Of Object, MethodInfo)(obj, method)))
+                    _subscribers.Add((subscription.Topic, obj, method))
                 Next
             Next
             For Each ev As EventInfo In obj.GetType().GetEvents(flags)
                 For Each publication As EventPublicationAttribute In ev.GetCustomAttributes(GetType(EventPublicationAttribute), True)
                     Dim handler As [Delegate] = [Delegate].CreateDelegate(ev.EventHandlerType, New Topic(Me, publication.Topic), GetType(Topic).GetMethod("Fire"))
                     ev.AddEventHandler(obj, handler)
-                    _publications.Add(New KeyValuePair(Of Object, KeyValuePair(Of EventInfo, [Delegate]))(obj, New KeyValuePair(Of EventInfo, [Delegate])(ev, handler)))
+                    _publications.Add((obj, ev, handler))
                 Next
             Next
         End Sub
 
         Friend Sub Unregister(ByVal obj As Object)
-            _subscribers.RemoveAll(Function(s) s.Value.Key Is obj)
-            For Each publication In _publications.Where(Function(p) p.Key Is obj).ToList()
-                publication.Value.Key.RemoveEventHandler(obj, publication.Value.Value)
+            _subscribers.RemoveAll(Function(s) s.Target Is obj)
+            For Each publication In _publications.Where(Function(p) p.Source Is obj).ToList()
+                publication.Publication.RemoveEventHandler(obj, publication.Handler)
                 _publications.Remove(publication)
             Next
         End Sub
@@ -199,9 +199,9 @@ Namespace Microsoft.Practices.CompositeUI.EventBroker
             End Sub
 
             Public Sub Fire(ByVal sender As Object, ByVal e As EventArgs)
-                For Each subscriber In _broker._subscribers.Where(Function(s) s.Key = _name).ToList()
+                For Each subscriber In _broker._subscribers.Where(Function(s) s.Topic = _name).ToList()
                     Try
-                        subscriber.Value.Value.Invoke(subscriber.Value.Key, New Object() {sender, e})
+                        subscriber.Method.Invoke(subscriber.Target, New Object() {sender, e})
                     Catch ex As TargetInvocationException
                         Global.System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
                     End Try
