@@ -281,12 +281,16 @@ Namespace TALMEBEX.Infrastructure.Control
             Return Nothing
         End Function
 
+        Private Sub SetSetting(ByVal control As Windows.Forms.Control, ByVal name As String, ByVal value As Object)
+            _values(control.Name & "." & name) = value
+        End Sub
+
         Public Function GetRequired(ByVal control As Windows.Forms.Control) As Boolean
             Return GetSetting(Of Boolean)(control, "Required")
         End Function
 
         Public Sub SetRequired(ByVal control As Windows.Forms.Control, ByVal value As Boolean)
-            _values(control.Name & ".Required") = value
+            SetSetting(control, "Required", value)
             control.Font = New Font(control.Font, If(value, FontStyle.Bold, FontStyle.Regular))
         End Sub
 
@@ -295,7 +299,7 @@ Namespace TALMEBEX.Infrastructure.Control
         End Function
 
         Public Sub SetNeverResize(ByVal control As Windows.Forms.Control, ByVal value As Boolean)
-            _values(control.Name & ".NeverResize") = value
+            SetSetting(control, "NeverResize", value)
         End Sub
 
         Public Function GetCanBeNegative(ByVal control As Windows.Forms.Control) As Boolean
@@ -303,7 +307,7 @@ Namespace TALMEBEX.Infrastructure.Control
         End Function
 
         Public Sub SetCanBeNegative(ByVal control As Windows.Forms.Control, ByVal value As Boolean)
-            _values(control.Name & ".CanBeNegative") = value
+            SetSetting(control, "CanBeNegative", value)
         End Sub
 
         Public Function GetIntegerLength(ByVal control As Windows.Forms.Control) As Byte
@@ -311,7 +315,7 @@ Namespace TALMEBEX.Infrastructure.Control
         End Function
 
         Public Sub SetIntegerLength(ByVal control As Windows.Forms.Control, ByVal value As Byte)
-            _values(control.Name & ".IntegerLength") = value
+            SetSetting(control, "IntegerLength", value)
         End Sub
 
         Public Function GetValueType(ByVal control As Windows.Forms.Control) As AcceptedType
@@ -319,7 +323,7 @@ Namespace TALMEBEX.Infrastructure.Control
         End Function
 
         Public Sub SetValueType(ByVal control As Windows.Forms.Control, ByVal value As AcceptedType)
-            _values(control.Name & ".ValueType") = value
+            SetSetting(control, "ValueType", value)
         End Sub
     End Class
 End Namespace
