@@ -1,6 +1,8 @@
+Imports System.Drawing.Printing
 Imports System.Reflection
 Imports BFPCStart
 Imports TALMEBEX.BFPCPeerCounseller
+Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -124,6 +126,14 @@ Public Module Harness
     ''' <summary>Texts of the labels the summary lays out for its infants, equipment and contacts.</summary>
     Public Function SummaryTexts(ByVal summary As BreastFeedingPeerCounselingSimmary) As String()
         Return Member(Of Panel)(summary, "pnlContact").Controls.OfType(Of Label)().Select(Function(l) l.Text).ToArray()
+    End Function
+
+    ''' <summary>Prints the full summary through a preview controller and gives the pages it built.</summary>
+    Public Function PrintSummary(ByVal summary As BreastFeedingPeerCounselingSimmary, Optional ByVal preview As PreviewPrintController = Nothing) As List(Of PrintSystemHelper.PrintPage)
+        Dim document = Member(Of PrintDocument)(summary, "_printDocument")
+        document.PrintController = If(preview, New PreviewPrintController)
+        document.Print()
+        Return Member(Of PrintSystemHelper.PrintJob)(summary, "_printJob").Pages
     End Function
 End Module
 

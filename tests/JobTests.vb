@@ -235,10 +235,7 @@ Public Class JobTests : Inherits ProgramTest
     Public Sub PrintFullSummaryBuildsEveryPageWithHeaderAndFooterImages()
         Dim summary = OpenSummary(Open())
         Dim preview As New PreviewPrintController
-        Dim document = Member(Of PrintDocument)(summary, "_printDocument")
-        document.PrintController = preview
-        document.Print()
-        Dim pages = Member(Of PrintSystemHelper.PrintJob)(summary, "_printJob").Pages
+        Dim pages = PrintSummary(summary, preview)
         Assert.Equal(preview.GetPreviewPageInfo().Length, pages.Count)
         Dim lines As String()() = pages.SelectMany(Function(p) p.Lines).Select(Function(l) l.Items.Where(Function(i) Not i.IsLine).Select(Function(i) i.Text).ToArray()).ToArray()
         Assert.Equal({"Name: ", "Ana Maria Garcia", "Category: ", "Breastfeeding"}, lines(1))

@@ -306,13 +306,6 @@ Public Class RuleTests : Inherits ProgramTest
         Assert.Equal(pageLines.Length, preview.GetPreviewPageInfo().Length)
     End Sub
 
-    Private Shared Function PrintSummary(ByVal summary As BreastFeedingPeerCounselingSimmary, Optional ByVal preview As PreviewPrintController = Nothing) As List(Of PrintSystemHelper.PrintPage)
-        Dim document = Member(Of PrintDocument)(summary, "_printDocument")
-        document.PrintController = If(preview, New PreviewPrintController)
-        document.Print()
-        Return Member(Of PrintSystemHelper.PrintJob)(summary, "_printJob").Pages
-    End Function
-
     ''' <summary>The visit form's estimate: the data file's contact types and topics need a second page; without the contact types they fit on one.</summary>
     <Theory>
     <InlineData("A", 2)>
