@@ -146,6 +146,7 @@ Public Class JobTests : Inherits ProgramTest
         Press(contacts, "Delete")
         Assert.Equal(NewestContact, pregnancy.cBFPCContactDeletedList.Single().ID)
         Assert.Equal(2, pregnancy.cBFPCContactList.Count)
+        Assert.Equal({"Milk supply"}, Checked(Member(Of WICCheckedListBox)(panel, "chklstPostPartum")))
         Assert.Null(pregnancy.BFPCExitDt)
         Assert.Null(Member(Of WICDateTimePicker)(panel, "dtmProgramExitDate").NullableValue)
         Assert.Equal("01/10/2027", Member(Of WICDateTimePicker)(panel, "dtmNextContactDate").NullableValue.Value.ToString("MM/dd/yyyy"))

@@ -63,12 +63,16 @@ Namespace TALMEBEX.Infrastructure.Control
 
         ''' <summary>
         ''' A reset list, as one that was sorted, shows its current item again in the bound controls; a
-        ''' change of the current item raises CurrentItemChanged, which Mono raises only while editing.
+        ''' change of the current item raises CurrentItemChanged, which Mono raises only while editing;
+        ''' the removal of the current item raises PositionChanged for the item that takes its place,
+        ''' which Mono does not raise.
         ''' </summary>
         Protected Overrides Sub OnListChanged(ByVal e As ListChangedEventArgs)
+            Dim currentDeleted As Boolean = e.ListChangedType = ListChangedType.ItemDeleted AndAlso e.NewIndex = Position
             MyBase.OnListChanged(e)
             If e.ListChangedType = ListChangedType.Reset Then ShowCurrent(True)
             If e.ListChangedType = ListChangedType.ItemChanged AndAlso e.NewIndex = Position Then OnCurrentItemChanged(EventArgs.Empty)
+            If currentDeleted Then OnPositionChanged(EventArgs.Empty)
         End Sub
 
         Protected Overrides Sub OnCurrentChanged(ByVal e As EventArgs)
@@ -237,6 +241,8 @@ Namespace TALMEBEX.Infrastructure.Control
                     Dim value As Object = MemberValue(item, ValueMember)
                     Items.Add(item, checkedItems.Any(Function(c) Equals(MemberValue(c, CheckedMember), value)))
                 Next
+                ' Mono draws the last item added unchecked until the list is painted again.
+                Invalidate()
             Finally
                 _binding = False
             End Try
