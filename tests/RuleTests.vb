@@ -57,6 +57,19 @@ Public Class RuleTests : Inherits ProgramTest
         Assert.Empty(Errors(window))
     End Sub
 
+    <Fact>
+    Public Sub AddForAFamilyWithoutACounselorAsksForOne()
+        Dim window As MainWindow = Open(100377)
+        Dim before As String = IO.File.ReadAllText(DataPath)
+        Press(Member(Of NavigatorUserControl)(window.Panel, "baseNavigatorUserControl"), "Add")
+        Assert.True(window.Panel.CurrentBFPC.isNew)
+        Assert.Contains("Peer Counselor is required.", Errors(window))
+        Press(window.Commands, "Save")
+        Assert.Equal(before, IO.File.ReadAllText(DataPath))
+        Choose(Member(Of WICComboBox)(window.Panel, "cboPeerCounselor"), New Guid("bbbbbbbb-0000-0000-0000-000000000004"))
+        Assert.DoesNotContain("Peer Counselor is required.", Errors(window))
+    End Sub
+
     <Theory>
     <InlineData(1, Nothing, Nothing, Nothing, "Contact Date cannot be a future date.")>
     <InlineData(0, Nothing, Nothing, Nothing, "")>

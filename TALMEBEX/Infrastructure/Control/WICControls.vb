@@ -139,10 +139,15 @@ Namespace TALMEBEX.Infrastructure.Control
         End Sub
     End Class
 
-    ''' <summary>A binding that writes the control's value to its source as soon as it changes.</summary>
+    ''' <summary>
+    ''' A binding that writes the control's value to its source as soon as it changes. Mono's constructor
+    ''' drops formattingEnabled, so it is set again: a value the source cannot take is then reported
+    ''' through BindingComplete, as on .NET, instead of thrown.
+    ''' </summary>
     Public Class WicBinding : Inherits Binding
         Public Sub New(ByVal propertyName As String, ByVal dataSource As Object, ByVal dataMember As String, ByVal formattingEnabled As Boolean)
             MyBase.New(propertyName, dataSource, dataMember, formattingEnabled, DataSourceUpdateMode.OnPropertyChanged)
+            Me.FormattingEnabled = formattingEnabled
         End Sub
     End Class
 
