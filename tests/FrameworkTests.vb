@@ -81,6 +81,21 @@ Public Class FrameworkTests : Inherits ProgramTest
     End Sub
 
     <Fact>
+    Public Sub DatePickerTakesTheDateItHoldsHiddenWhenItIsPickedWhileBlank()
+        Dim pregnancy As New cPregnancy
+        Dim picker = Shown(New WICDateTimePicker With {.CanBeNull = True})
+        picker.DataBindings.Add(New Binding("NullableOffset", New BindingSource With {.DataSource = New ClientList(Of cPregnancy) From {pregnancy}}, "BFPCExitDt", True, DataSourceUpdateMode.Never))
+        Dim entered As Integer = 0
+        AddHandler picker.ValidDateEntered, Sub() entered += 1
+        Dim hidden As Date = CType(picker, DateTimePicker).Value
+        Dim calendar = Member(Of MonthCalendar)(picker, "month_calendar")
+        GetType(MonthCalendar).GetMethod("OnDateSelected", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(calendar, {New DateRangeEventArgs(hidden.Date, hidden.Date)})
+        Assert.Equal(1, entered)
+        Assert.Equal(hidden.Date, pregnancy.BFPCExitDt.Value.Date)
+        Assert.Equal(hidden.Date, picker.NullableValue.Value.Date)
+    End Sub
+
+    <Fact>
     Public Sub CheckedListChecksTheBoundEntriesWithoutItemCheckAndKeepsThemWhileReadOnly()
         Dim list = Shown(New WICCheckedListBox With {.DisplayMember = "NameWithYield", .ValueMember = "ID", .CheckedMember = "ID"})
         Dim topics As New ClientList(Of cBFPCDocType) From {Topic("a", "POST", "A"), Topic("b", "POST", "A"), Topic("c", "POST", "A")}

@@ -35,9 +35,15 @@ Namespace TALMEBEX.Infrastructure.Control
         Public Property UsingShortDate As Boolean
         Public Property CanBeNull As Boolean
 
+        ''' <summary>
+        ''' Mono's drop-down calendar leaves the value unchanged when the date it already holds is picked,
+        ''' so a blank picker takes that date when its calendar reports the pick.
+        ''' </summary>
         Public Sub New()
             Format = DateTimePickerFormat.Custom
             MyBase.CustomFormat = _customFormat
+            Dim calendar As MonthCalendar = TryCast(GetType(DateTimePicker).GetField("month_calendar", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)?.GetValue(Me), MonthCalendar)
+            If calendar IsNot Nothing Then AddHandler calendar.DateSelected, Sub() If _isNull Then OnValueChanged(EventArgs.Empty)
         End Sub
 
         Public Shadows Property CustomFormat As String
@@ -122,18 +128,24 @@ Namespace TALMEBEX.Infrastructure.Control
             _settingValue = True
             Try
                 _isNull = value < MinDate OrElse value > MaxDate
-                MyBase.CustomFormat = If(_isNull, " ", _customFormat)
+                ShowFormat()
                 If Not _isNull Then MyBase.Value = value
             Finally
                 _settingValue = False
             End Try
         End Sub
 
+        ''' <summary>Shows the picker blank or with its format; Mono does not repaint for a change of format alone.</summary>
+        Private Sub ShowFormat()
+            MyBase.CustomFormat = If(_isNull, " ", _customFormat)
+            Invalidate()
+        End Sub
+
         Protected Overrides Sub OnValueChanged(ByVal eventargs As EventArgs)
             MyBase.OnValueChanged(eventargs)
             If _settingValue OrElse _readOnly Then Return
             _isNull = False
-            MyBase.CustomFormat = _customFormat
+            ShowFormat()
             RaiseEvent ValidDateEntered(Me, EventArgs.Empty)
             WriteBack()
         End Sub
