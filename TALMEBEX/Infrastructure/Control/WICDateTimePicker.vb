@@ -52,7 +52,7 @@ Namespace TALMEBEX.Infrastructure.Control
             End Get
             Set(ByVal value As String)
                 _customFormat = value
-                If Not _isNull Then MyBase.CustomFormat = value
+                ShowFormat()
             End Set
         End Property
 
