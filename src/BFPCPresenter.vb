@@ -409,7 +409,7 @@ Public WriteOnly Property SACS() As IBFPCService
             End If
 
             'BFPC Pに! C BF PC Contact Date less than Pregnancy LMP Date Ⅰ 
-            If CurrPreg.LastMenstrualPeriod.HasValue And CurrBFPC.ContactDt.ToString <> String.Empty Then
+            If CurrPreg.LastMenstrualPeriod.HasValue AndAlso Not CurrBFPC Is Nothing AndAlso CurrBFPC.ContactDt.ToString <> String.Empty Then
                 ' A contact dated on the LMP day passes; only earlier days fail.
                 If CurrBFPC.ContactDt.Date < CurrPreg.LastMenstrualPeriod.Value.Date Then
                     Dim lst_Fields As New List(Of String)

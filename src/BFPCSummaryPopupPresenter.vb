@@ -31,6 +31,7 @@ Public Class BFPCSummaryPopupPresenter
     Private _codeService As ICodeService
     Private _SACSDataset As BFPCService
     Private _SACS As IBFPCService
+    Private _BFPCDocTypes As ClientList(Of cBFPCDocType)
     Private _translator As IEntityTranslatorService
     Private _laClinicService As ILocalAgencyService
     Private _strErrorMsg As StringBuilder = Nothing
@@ -210,11 +211,11 @@ Public Class BFPCSummaryPopupPresenter
 #End Region
     Public Property SACSDataset() As ClientList(Of cBFPCDocType)
         Set(ByVal value As ClientList(Of cBFPCDocType))
-            _SACS = value
+            _BFPCDocTypes = value
         End Set
         Get
             Dim returnValue As ClientList(Of cBFPCDocType)
-            returnValue = _SACS.GetBFPCDOCs()
+            returnValue = If(_BFPCDocTypes, _SACS.GetBFPCDOCs())
             Return returnValue
         End Get
     End Property

@@ -500,6 +500,8 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                     Dim g As Drawing.Graphics, myFont As New System.Drawing.Font("Tahoma", 8, FontStyle.Regular), c As New Drawing.SizeF(0, 0)
                     g = BFList.CreateGraphics()
                     c = g.MeasureString(BFList.Text, myFont)
+                    g.Dispose()
+                    myFont.Dispose()
 
                     BFList.AutoSize = False
                     BFList.Width = 400
@@ -677,6 +679,8 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
 
                     g = InfCurrAgeData.CreateGraphics()
                     c = g.MeasureString(InfCurrAgeData.Text, myFont)
+                    g.Dispose()
+                    myFont.Dispose()
                     InfCurrAgeData.AutoSize = False
 
                     InfCurrAgeData.Width = 440
@@ -692,11 +696,11 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                     InfCurrAgeData.Text = ArrayListToString(_infCurrAge, ",")
 
 
-                    InfCurrAgeData.Size = New Drawing.Size(400, 20)
+                    InfCurrAgeData.Size = New Drawing.Size(400, InfCurrAgeData.Height)
                     InfCurrAgeData.Location = New Point(XFullNameValue + 120, YContactCT)
                     pnlContact.Controls.Add(InfCurrAgeData)
 
-                    YContactCT = YContactCT + InfCurrWeightData.Height
+                    YContactCT = YContactCT + InfCurrAgeData.Height
 
                     InfCurrWeightLabel.Text = "Infant Current Weight:"
                     InfCurrWeightLabel.TextAlign = System.Drawing.ContentAlignment.MiddleRight
@@ -712,7 +716,9 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                     Dim g1 As Drawing.Graphics, myFont1 As New System.Drawing.Font("Tahoma", 8, FontStyle.Regular), c1 As New Drawing.SizeF(0, 0)
 
                     g1 = InfCurrWeightData.CreateGraphics()
-                    c1 = g1.MeasureString(InfCurrAgeData.Text, myFont1)
+                    c1 = g1.MeasureString(InfCurrWeightData.Text, myFont1)
+                    g1.Dispose()
+                    myFont1.Dispose()
                     InfCurrWeightData.AutoSize = False
 
                     InfCurrWeightData.Width = 440
@@ -726,11 +732,11 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                     Else
                         InfCurrWeightData.Height = 18
                     End If
-                    InfCurrWeightData.Size = New Drawing.Size(400, 20)
+                    InfCurrWeightData.Size = New Drawing.Size(400, InfCurrWeightData.Height)
                     InfCurrWeightData.Location = New Point(XFullNameValue + 120, YContactCT)
                     pnlContact.Controls.Add(InfCurrWeightData)
 
-                    YContactCT = YContactCT + CntTopicsData.Height
+                    YContactCT = YContactCT + InfCurrWeightData.Height
 
 
                     CntTopicsLable.Text = "Content Topics:"
@@ -748,6 +754,8 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
 
                     g2 = CntTopicsData.CreateGraphics()
                     c2 = g2.MeasureString(CntTopicsData.Text, myFont2)
+                    g2.Dispose()
+                    myFont2.Dispose()
                     CntTopicsData.AutoSize = False
 
                     CntTopicsData.Width = 400
@@ -785,6 +793,8 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
 
                     g3 = PrenatalNotesData.CreateGraphics()
                     c3 = g3.MeasureString(contact.NotesNull.Replace(vbNewLine, " "), myFont3)
+                    g3.Dispose()
+                    myFont3.Dispose()
                     PrenatalNotesData.AutoSize = False
 
                     PrenatalNotesData.Width = 400
@@ -1881,7 +1891,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                             ' trimming and upper-casing) can match an infant name. Names are
                             ' compared as they stand, without the trimming that BindData
                             ' applies.
-                            If participant.CurrentParticipantType.ParticipantTypeCD.Trim().ToUpper() = "I" Then
+                            If participant.IsInfant Then
 
                                 Dim fullname As String = participant.FullNameFirstNameFirst
                                 If infrName = fullname Then

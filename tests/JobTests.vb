@@ -251,7 +251,8 @@ Public Class JobTests : Inherits ProgramTest
 
     <Fact>
     Public Sub PrintVisitFormPrintsAsManyPagesAsItsFooterCounts()
-        Dim summary = OpenSummary(Open())
+        ' A family member with no participant type, listed before the infant, is passed over.
+        Dim summary = OpenSummary(Open(edit:=Sub(d) d.Descendants("cParticipant").First(Function(p) p.@FirstName = "Lucia").AddBeforeSelf(<cParticipant FirstName="Tom" LastName="Garcia"/>)))
         Dim preview As New PreviewPrintController
         Dim document = Member(Of PrintDocument)(summary, "pdvisit")
         document.PrintController = preview

@@ -88,6 +88,7 @@ Public Class RuleTests : Inherits ProgramTest
         If lmpDay.HasValue Then pregnancy.LastMenstrualPeriod = Date.Today.AddDays(lmpDay.Value)
         Assert.Equal(message = "", CBool(Presenter(window).Validate(pregnancy, contact)))
         Assert.Equal(If(message = "", New String() {}, {message}), Errors(window))
+        If lmpDay.HasValue Then Assert.True(CBool(Presenter(window).Validate(pregnancy, Nothing)))
     End Sub
 
     <Fact>
