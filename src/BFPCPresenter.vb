@@ -113,23 +113,19 @@ Public WriteOnly Property SACS() As IBFPCService
     End Property
 
     'UAT-1730
-    Friend ReadOnly Property InAccurateContactCodes As ClientList(Of CodeController.Interface.BusinessEntities.cCode)
+    Friend ReadOnly Property ContactTypeCodes As ClientList(Of CodeController.Interface.BusinessEntities.cCode)
         Get
-            Dim inAccurateContactCodeType As New CodeController.Interface.BusinessEntities.cCodeType
-
-            inAccurateContactCodeType = _codeService.GetCodeList(35, True)
-            Dim cCodeTypeList As New ClientList(Of CodeController.Interface.BusinessEntities.cCode)
-            ' This is the unfiltered list; ActiveInAccurateContactCodes narrows it to status "A".
-            Return inAccurateContactCodeType.cCodeList
+            Dim contactTypeCodeType As CodeController.Interface.BusinessEntities.cCodeType = _codeService.GetCodeList(35, True)
+            ' This is the unfiltered list; ActiveContactTypeCodes narrows it to status "A".
+            Return contactTypeCodeType.cCodeList
 
         End Get
     End Property
 
     'UAT-1730
-    Friend ReadOnly Property ActiveInAccurateContactCodes As ClientList(Of CodeController.Interface.BusinessEntities.cCode)
+    Friend ReadOnly Property ActiveContactTypeCodes As ClientList(Of CodeController.Interface.BusinessEntities.cCode)
         Get
-            Dim activecWindowCodeList As New ClientList(Of CodeController.Interface.BusinessEntities.cCode)
-            Dim codeList As ClientList(Of CodeController.Interface.BusinessEntities.cCode) = Me.InAccurateContactCodes
+            Dim codeList As ClientList(Of CodeController.Interface.BusinessEntities.cCode) = Me.ContactTypeCodes
             Dim codes As New ClientList(Of CodeController.Interface.BusinessEntities.cCode)
             ' Only codes whose Status is "A" are kept.
             Dim conditionHash As New Hashtable

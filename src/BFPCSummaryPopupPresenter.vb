@@ -106,29 +106,26 @@ Public Class BFPCSummaryPopupPresenter
     End Sub
 #End Region
 #Region "Datasets"
-    Friend ReadOnly Property InAccurateContactCodes() As ClientList(Of cCode)
+    Friend ReadOnly Property ContactTypeCodes() As ClientList(Of cCode)
         Get
-            Dim strStatus As New cCodeType
-            strStatus = _codeService.GetCodeList(35, True)
+            Dim contactTypeCodeType As cCodeType = _codeService.GetCodeList(35, True)
 
-            Dim torList As New ClientList(Of cCode)
-            Return strStatus.cCodeList
+            Return contactTypeCodeType.cCodeList
         End Get
     End Property
     ''' <summary>
     ''' Keeps only codes whose Status is "A"; the full list is fetched again on every access.
     ''' </summary>
-    Friend ReadOnly Property ActiveInAccurateContactCodes() As ClientList(Of cCode)
+    Friend ReadOnly Property ActiveContactTypeCodes() As ClientList(Of cCode)
         Get
-            Dim torList As New ClientList(Of cCode)
-            Dim inactConCodes As ClientList(Of cCode)
-            Dim activeInactConCodes As ClientList(Of cCode)
-            inactConCodes = Me.InAccurateContactCodes
-            activeInactConCodes = New ClientList(Of cCode)
+            Dim codeList As ClientList(Of cCode)
+            Dim codes As ClientList(Of cCode)
+            codeList = Me.ContactTypeCodes
+            codes = New ClientList(Of cCode)
             Dim h As New Hashtable()
             h.Add("Status", "A")
-            inactConCodes.FindIntheList(h, activeInactConCodes)
-            Return activeInactConCodes
+            codeList.FindIntheList(h, codes)
+            Return codes
         End Get
     End Property
 #End Region

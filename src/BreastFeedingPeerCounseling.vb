@@ -197,8 +197,8 @@ Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
         cboContactType.DataBindings.Clear()
         cboContactType.ValueMember = "AssignedCd"
         cboContactType.DisplayMember = "LongDc"
-        cboContactType.MyList = _presenter.InAccurateContactCodes
-        cboContactType.MyActiveList = _presenter.ActiveInAccurateContactCodes
+        cboContactType.MyList = _presenter.ContactTypeCodes
+        cboContactType.MyActiveList = _presenter.ActiveContactTypeCodes
         cboContactType.DataBindings.Add(New System.Windows.Forms.Binding("selectedValue", bsBFPCContact, "ContactTypeCd", True))
         BindComboPeerCounseler()
         baseNavigatorPreg.BindingSource = bsPregnancy

@@ -2141,7 +2141,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                         End If
                         Dim contctCd As CodeController.Interface.BusinessEntities.cCode
 
-                        For Each contctCd In _presenter.ActiveInAccurateContactCodes
+                        For Each contctCd In _presenter.ActiveContactTypeCodes
 
                             If contctCd.LongDc.ToString() <> String.Empty Then
 
@@ -2149,8 +2149,8 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                                 ' index before the overflow test, so an item that does not fit
                                 ' becomes the first one drawn on the next page. Items with a
                                 ' lower index are skipped on later pages.
-                                If _presenter.ActiveInAccurateContactCodes.IndexOf(contctCd) >= tmpvalcontact Then
-                                    tmpvalcontact = _presenter.ActiveInAccurateContactCodes.IndexOf(contctCd)
+                                If _presenter.ActiveContactTypeCodes.IndexOf(contctCd) >= tmpvalcontact Then
+                                    tmpvalcontact = _presenter.ActiveContactTypeCodes.IndexOf(contctCd)
 
                                     ' The overflow test reserves two steps (0.319417298) for
                                     ' the item and keeps 0.2 in above the footer image. With
@@ -2202,7 +2202,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                                     ' it is nonzero once the checklist is past its first code.
                                     ' That keeps the participant header and the "Type Of
                                     ' Contact" heading from being redrawn on a later page.
-                                    _currcontact = _presenter.ActiveInAccurateContactCodes.IndexOf(contctCd)
+                                    _currcontact = _presenter.ActiveContactTypeCodes.IndexOf(contctCd)
 
                                     headerHeight = headerHeight + f.GetHeight(e.Graphics)
                                     g.PageUnit = System.Drawing.GraphicsUnit.Point
@@ -2533,7 +2533,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
 
         Dim contcd As CodeController.Interface.BusinessEntities.cCode
 
-        For Each contcd In _presenter.ActiveInAccurateContactCodes
+        For Each contcd In _presenter.ActiveContactTypeCodes
             If contcd.LongDc.ToString() <> String.Empty Then
                 ' Each contact code with non-empty LongDc adds two steps, 0.319417298. Codes
                 ' with empty text are skipped, as they are on the form.
