@@ -56,7 +56,7 @@ Public Class BFPCPresenter : Inherits CSViewModule.ClinicServicePresenter(Of IBF
 
 
     <ServiceDependency()> _
-    Public WriteOnly Property CodeService1() As ICodeService
+    Public WriteOnly Property CodeService() As ICodeService
         Set(ByVal value As ICodeService)
             _codeService = value
         End Set
@@ -99,7 +99,7 @@ Public WriteOnly Property SACS() As IBFPCService
         End Set
     End Property
 
-    Public Property Participantlist() As Integer
+    Public Property ParticipantCount() As Integer
 
         Get
             ' The count is always recomputed from the current family, so a value set through the

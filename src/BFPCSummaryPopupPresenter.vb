@@ -51,7 +51,7 @@ Public Class BFPCSummaryPopupPresenter
         End Set
     End Property
     <ServiceDependency()> _
-    Public WriteOnly Property CodeService1() As ICodeService
+    Public WriteOnly Property CodeService() As ICodeService
         Set(ByVal value As ICodeService)
             _codeService = value
         End Set

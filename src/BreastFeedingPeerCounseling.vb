@@ -444,8 +444,8 @@ Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
         _currentItem = Me.CurrentBFPC
 
         MyBase.OnShown(e)
-        ' Add is enabled only when the presenter's Participantlist is above zero.
-        baseNavigatorUserControl.NavigatorAddIsEnabled = _presenter.Participantlist > 0
+        ' Add is enabled only when the presenter's ParticipantCount is above zero.
+        baseNavigatorUserControl.NavigatorAddIsEnabled = _presenter.ParticipantCount > 0
 
         If Not Me.bsBFPCContact Is Nothing Then
             If bsBFPCContact.Count = 0 Then
