@@ -163,7 +163,6 @@ Public WriteOnly Property SACS() As IBFPCService
     ''' </summary>
     Public Sub ClearErrorMessages()
         Dim lst_cErrorMessages As New ClientList(Of cErrorMessage)
-        lst_cErrorMessages.Clear()
 
         If Not _strErrorMsg Is Nothing Then
             _strErrorMsg.Length = 0

@@ -211,9 +211,7 @@ Public Class BFPCSummaryPopupPresenter
             _BFPCDocTypes = value
         End Set
         Get
-            Dim returnValue As ClientList(Of cBFPCDocType)
-            returnValue = If(_BFPCDocTypes, _SACS.GetBFPCDOCs())
-            Return returnValue
+            Return If(_BFPCDocTypes, _SACS.GetBFPCDOCs())
         End Get
     End Property
     ''' <summary>
@@ -258,11 +256,9 @@ Public Class BFPCSummaryPopupPresenter
     ''' </summary>
     Private Sub GetUIOutputImages()
         Try
-            Dim OutputImageConColl As ClientList(Of cUIOutputImage) = Nothing
-
             '******** Default Search Criterea *********'
 
-            OutputImageConColl = WorkItem.Services.Get(Of IUIOutputImageService)(True).GetUIOutputImages
+            Dim OutputImageConColl As ClientList(Of cUIOutputImage) = WorkItem.Services.Get(Of IUIOutputImageService)(True).GetUIOutputImages
 
 
             Dim h As New Hashtable()
@@ -284,7 +280,7 @@ Public Class BFPCSummaryPopupPresenter
     Public ReadOnly Property HeaderImage() As Image
         Get
             Dim retImage As Image = Nothing
-            Dim imgStream As New MemoryStream
+            Dim imgStream As MemoryStream
             If Not _headerImage Is Nothing Then
                 ' The stream is never closed because an Image made by Image.FromStream needs its
                 ' stream open for the Image's whole lifetime.
@@ -300,7 +296,7 @@ Public Class BFPCSummaryPopupPresenter
     Public ReadOnly Property FooterImage() As Image
         Get
             Dim retImage As Image = Nothing
-            Dim imgStream As New MemoryStream
+            Dim imgStream As MemoryStream
             If Not _footerImage Is Nothing Then
                 imgStream = New MemoryStream(_footerImage.OutputImage)
                 retImage = Image.FromStream(imgStream)

@@ -330,7 +330,7 @@ Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
 
     End Sub
     Public Sub BindChkLst(ByVal currBFPC As cBFPCContact)
-        Dim bfpcDocTypes As New ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCDocType)
+        Dim bfpcDocTypes As ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCDocType)
         ' Both topic lists are rebuilt on every call. The ItemCheck handlers index them by the
         ' checklist position, so their order must match the items shown.
         _postDocList = New ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCDocType)
@@ -352,9 +352,6 @@ Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
 
             Dim checkedcBFPC As New ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCDocType)
             Dim bfpc As New BFPCController.Interface.BusinessEntities.cBFPCDocType
-            Dim cBFPCDocList As New ClientList(Of cBFPCDocumentation)
-
-            cBFPCDocList = currBFPC.cBFPCDocumentationList
 
             For Each item As cBFPCDocumentation In currBFPC.cBFPCDocumentationList
                 For Each cbfpItem As BFPCController.Interface.BusinessEntities.cBFPCDocType In bfpcDocTypes
@@ -392,8 +389,8 @@ Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
     End Sub
 
     Public Sub BindComboPeerCounseler()
-        Dim AllBfpcs As New ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCReadOnly)
-        Dim ActiveBfpcs As New ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCReadOnly)
+        Dim AllBfpcs As ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCReadOnly)
+        Dim ActiveBfpcs As ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCReadOnly)
         ' The full counselor list serves for display, and the active list is limited to the
         ' family's local agency. Both are sorted by first name.
         Dim currLACGUID As Guid = _presenter.CurrentFamily.LocalAgencyId
