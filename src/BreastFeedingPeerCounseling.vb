@@ -123,7 +123,7 @@ Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
 
         ' The pregnancy is captured before RemoveCurrent, because its dates are reset after the
         ' contact is gone.
-        Dim newPreg As cPregnancy = bsPregnancy.Current
+        Dim currPreg As cPregnancy = bsPregnancy.Current
         Dim bDelete As Boolean = _presenter.ConfirmDeletion("BF PC Documentation Data")
 
 
@@ -133,11 +133,11 @@ Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
             End If
             CType(bsParticipant.Current, cParticipant).cPregnancyList = bsPregnancy.List
             bsBFPCContact.RemoveCurrent()
-            If Not newPreg Is Nothing Then
+            If Not currPreg Is Nothing Then
                 ' After any delete, the exit date is cleared and the next-contact date goes back
                 ' to its saved value.
-                newPreg.BFPCExitDt = Nothing
-                newPreg.BFPCNextContactDt = newPreg.BFPCNextContactDtAsSaved
+                currPreg.BFPCExitDt = Nothing
+                currPreg.BFPCNextContactDt = currPreg.BFPCNextContactDtAsSaved
                 ' ReadValue pulls the reset values into the pickers. Their bindings use
                 ' DataSourceUpdateMode.Never, so they never write back by themselves.
                 dtmNextContactDate.DataBindings(0).ReadValue()
@@ -147,7 +147,7 @@ Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
             _presenter.ClearErrorMessages()
             ' When the last contact of the pregnancy is removed, both topic lists are rebound
             ' empty.
-            If Not newPreg Is Nothing AndAlso newPreg.cBFPCContactList.Count = 0 Then
+            If Not currPreg Is Nothing AndAlso currPreg.cBFPCContactList.Count = 0 Then
                 BindChkLst(Nothing)
             End If
 
@@ -350,20 +350,20 @@ Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
 
             Next
 
-            Dim checkedcBFPC As New ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCDocType)
-            Dim bfpc As New BFPCController.Interface.BusinessEntities.cBFPCDocType
+            Dim checkedDocTypes As New ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCDocType)
+            Dim docType As New BFPCController.Interface.BusinessEntities.cBFPCDocType
 
             For Each item As cBFPCDocumentation In currBFPC.cBFPCDocumentationList
                 For Each cbfpItem As BFPCController.Interface.BusinessEntities.cBFPCDocType In bfpcDocTypes
                     If cbfpItem.ID = item.BFPCT_ID Then
                         ' The saved topic row takes its display name from the matching topic type.
                         item.NameOfDoc = cbfpItem.NameWithYield
-                        bfpc = cbfpItem
+                        docType = cbfpItem
                     End If
                 Next
-                checkedcBFPC.Add(bfpc)
+                checkedDocTypes.Add(docType)
             Next
-            For Each item As BFPCController.Interface.BusinessEntities.cBFPCDocType In checkedcBFPC
+            For Each item As BFPCController.Interface.BusinessEntities.cBFPCDocType In checkedDocTypes
                 If item.DocTypeCd = "POST" Then
                     postChecked.Add(item)
                 Else
