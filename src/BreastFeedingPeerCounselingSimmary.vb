@@ -121,10 +121,10 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
     ''' records _bfpcname and _bFPCAdd for the printouts, and _pnlWeight for the scroll range.
     ''' </summary>
     Public Sub BindData() Implements IBFPCSummaryPopup.BindData
-        Dim currFirstName As String = "NA"
-        Dim currMI As String = "NA"
-        Dim currLastName As String = "NA"
-        Dim currSuffix As String = "NA"
+        Dim infantWeeksGestation As String = "NA"
+        Dim infantDOB As String = "NA"
+        Dim infantName As String = "NA"
+        Dim infantBirthWeight As String = "NA"
 
         Dim XValue As Integer = 0
         Dim XFullNameValue As Integer
@@ -238,13 +238,12 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                     Dim infrName As String = inf.InfantFullName.Trim
                     Dim currPregid As Guid = inf.Preg_ID
 
-                    ' In this loop currLastName holds the infant name, currMI the birth date,
-                    ' currFirstName weeks gestation and currSuffix birth weight. Each starts
-                    ' as "NA" for every infant, so an unmatched infant shows "NA" throughout.
-                    currFirstName = "NA"
-                    currMI = "NA"
-                    currSuffix = "NA"
-                    currLastName = "NA"
+                    ' Each detail starts as "NA" for every infant, so an unmatched infant shows
+                    ' "NA" throughout.
+                    infantWeeksGestation = "NA"
+                    infantDOB = "NA"
+                    infantBirthWeight = "NA"
+                    infantName = "NA"
                     _infName.Clear()
                     _DOB.Clear()
                     _birthWeight.Clear()
@@ -254,11 +253,11 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                         ' Both names are trimmed before comparing, and the first family member
                         ' with the same full name supplies the details.
                         If infrName = fullname Then
-                            currLastName = fullname
+                            infantName = fullname
                             If participant.BirthDtDate.HasValue Then
-                                currMI = participant.BirthDtDate.Value.ToString("MM/dd/yyyy")
+                                infantDOB = participant.BirthDtDate.Value.ToString("MM/dd/yyyy")
                             Else
-                                currMI = "NA"
+                                infantDOB = "NA"
                             End If
 
 
@@ -287,15 +286,15 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
 
                             If Not participant.CurrentBirthAnthro Is Nothing Then
                                 If participant.CurrentBirthAnthro.DiagnosedWeeksGestationNr.HasValue Then
-                                    currFirstName = participant.CurrentBirthAnthro.DiagnosedWeeksGestationString
+                                    infantWeeksGestation = participant.CurrentBirthAnthro.DiagnosedWeeksGestationString
                                 Else
-                                    currFirstName = participant.CurrentBirthAnthro.WeeksGestationString
+                                    infantWeeksGestation = participant.CurrentBirthAnthro.WeeksGestationString
                                 End If
 
                                 If participant.CurrentBirthAnthro.WeightLBS.HasValue Then
-                                    currSuffix = participant.CurrentAnthro.convertDecimaltoFractionWithLabel(True, participant.CurrentBirthAnthro.WeightLBS.Value, True)
+                                    infantBirthWeight = participant.CurrentAnthro.convertDecimaltoFractionWithLabel(True, participant.CurrentBirthAnthro.WeightLBS.Value, True)
                                 Else
-                                    currSuffix = "NA"
+                                    infantBirthWeight = "NA"
                                 End If
 
 
@@ -305,10 +304,10 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                         End If
                     Next
 
-                    _infName.Add(currLastName)
-                    _DOB.Add(currMI)
-                    _weeksGestation.Add(currFirstName)
-                    _birthWeight.Add(currSuffix)
+                    _infName.Add(infantName)
+                    _DOB.Add(infantDOB)
+                    _weeksGestation.Add(infantWeeksGestation)
+                    _birthWeight.Add(infantBirthWeight)
 
 
                     FullNameLabel.Text = "Infant's Name:"
@@ -319,7 +318,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                     FullNameLabel.Size = New Drawing.Size(100, 20)
                     pnlContact.Controls.Add(FullNameLabel)
 
-                    FullNameData.Text = currLastName
+                    FullNameData.Text = infantName
                     FullNameData.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
                     FullNameData.AutoEllipsis = True
                     FullNameData.Location = New System.Drawing.Point(XFullNameValue, YValue)
@@ -332,7 +331,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                     WksGestationLabel.Size = New Drawing.Size(100, 20)
                     pnlContact.Controls.Add(WksGestationLabel)
 
-                    WksGestationData.Text = currFirstName
+                    WksGestationData.Text = infantWeeksGestation
                     WksGestationData.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
                     WksGestationData.Location = New System.Drawing.Point(XFullNameValue, YContactCT)
                     WksGestationData.Size = New Drawing.Size(70, 20)
@@ -346,7 +345,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                     DOBLabel.Size = New Drawing.Size(70, 20)
                     pnlContact.Controls.Add(DOBLabel)
 
-                    DOBData.Text = currMI
+                    DOBData.Text = infantDOB
                     DOBData.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
                     ' The value column is at 100 + 330 - 30 = 400, which is the right edge of
                     ' the DOB caption (330 + 70).
@@ -360,7 +359,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                     BirthWtLabel.Size = New Drawing.Size(70, 20)
                     pnlContact.Controls.Add(BirthWtLabel)
 
-                    BirthWtData.Text = currSuffix
+                    BirthWtData.Text = infantBirthWeight
                     BirthWtData.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
                     BirthWtData.Location = New System.Drawing.Point(XFullNameValue + ((XValue + dob) - 30), YContactCT)
                     BirthWtData.Size = New Drawing.Size(100, 20)
@@ -387,7 +386,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                 FullNameLabel.Size = New Drawing.Size(100, 20)
                 pnlContact.Controls.Add(FullNameLabel)
 
-                FullNameData.Text = currLastName
+                FullNameData.Text = infantName
                 FullNameData.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
                 FullNameData.Location = New System.Drawing.Point(XFullNameValue, YValue)
                 FullNameData.Size = New Drawing.Size(100, 20)
@@ -399,7 +398,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                 WksGestationLabel.Size = New Drawing.Size(100, 20)
                 pnlContact.Controls.Add(WksGestationLabel)
 
-                WksGestationData.Text = currFirstName
+                WksGestationData.Text = infantWeeksGestation
                 WksGestationData.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
                 WksGestationData.Location = New System.Drawing.Point(XFullNameValue, YContactCT)
                 WksGestationData.Size = New Drawing.Size(70, 20)
@@ -413,7 +412,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                 DOBLabel.Size = New Drawing.Size(70, 20)
                 pnlContact.Controls.Add(DOBLabel)
 
-                DOBData.Text = currMI
+                DOBData.Text = infantDOB
                 DOBData.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
                 ' Without infants, the captions start at 316 and the values at 100 + 316 =
                 ' 416, which is 30 px past the caption's right edge at 386.
@@ -427,7 +426,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                 BirthWtLabel.Size = New Drawing.Size(70, 20)
                 pnlContact.Controls.Add(BirthWtLabel)
 
-                BirthWtData.Text = currSuffix
+                BirthWtData.Text = infantBirthWeight
                 BirthWtData.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
                 BirthWtData.Location = New System.Drawing.Point(XFullNameValue + (XValue + dob), YContactCT)
                 BirthWtData.Size = New Drawing.Size(100, 20)
@@ -1012,20 +1011,20 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                     _infCurrWeight.Clear()
                     If _presenter.CurrentPregnancy.cInfantBornList.Count > 0 Then
 
-                        Dim currFirstName As String = "NA"
-                        Dim currMI As String = "NA"
-                        Dim currSuffix As String = "NA"
-                        Dim currLastName As String = "NA"
+                        Dim infantName As String = "NA"
+                        Dim infantDOB As String = "NA"
+                        Dim infantBirthWeight As String = "NA"
+                        Dim infantWeeksGestation As String = "NA"
 
                         For Each inf As ClinicServicesDataModule.Interface.BusinessEntities.cInfantBorn In _presenter.CurrentPregnancy.cInfantBornList
                             Dim currParticipant As ClinicServicesDataModule.Interface.BusinessEntities.cParticipant = _presenter.CurrentFamilyMember
                             Dim infBornCount As Integer = _presenter.CurrentPregnancy.cInfantBornList.Count
                             Dim currntInf As New ArrayList()
                             Dim infrName As String = inf.InfantFullName
-                            currFirstName = "NA"
-                            currMI = "NA"
-                            currSuffix = "NA"
-                            currLastName = "NA"
+                            infantName = "NA"
+                            infantDOB = "NA"
+                            infantBirthWeight = "NA"
+                            infantWeeksGestation = "NA"
 
 
                             ' Only infants at or after index valinf are added, and valinf
@@ -1044,17 +1043,17 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                                     ' matching family member is used.
                                     If infrName = fullname Then
                                         If (infrName.Length > 50) Then
-                                            currFirstName = infrName.Substring(0, 50)
+                                            infantName = infrName.Substring(0, 50)
                                         Else
-                                            currFirstName = infrName
+                                            infantName = infrName
                                         End If
 
 
                                         If participant.BirthDtDate.HasValue Then
-                                            currMI = participant.BirthDtDate.Value.ToString("MM/dd/yyyy")
+                                            infantDOB = participant.BirthDtDate.Value.ToString("MM/dd/yyyy")
                                         Else
 
-                                            currMI = "NA"
+                                            infantDOB = "NA"
 
                                         End If
 
@@ -1083,21 +1082,19 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                                         End If
                                         If Not participant.CurrentBirthAnthro Is Nothing Then
                                             If participant.CurrentBirthAnthro.DiagnosedWeeksGestationNr.HasValue Then
-                                                ' In this loop currFirstName holds the infant name,
-                                                ' currMI the birth date, currLastName weeks
-                                                ' gestation and currSuffix birth weight. A diagnosed
-                                                ' gestation takes precedence over the recorded one.
-                                                currLastName = participant.CurrentBirthAnthro.DiagnosedWeeksGestationString
+                                                ' A diagnosed gestation takes precedence over the
+                                                ' recorded one.
+                                                infantWeeksGestation = participant.CurrentBirthAnthro.DiagnosedWeeksGestationString
                                             Else
-                                                currLastName = participant.CurrentBirthAnthro.WeeksGestationString
+                                                infantWeeksGestation = participant.CurrentBirthAnthro.WeeksGestationString
                                             End If
 
                                             If participant.CurrentBirthAnthro.WeightLBS.HasValue Then
                                                 ' Birth weight always passes True as the last flag,
                                                 ' whatever the infant's age.
-                                                currSuffix = participant.CurrentAnthro.convertDecimaltoFractionWithLabel(True, participant.CurrentBirthAnthro.WeightLBS.Value, True)
+                                                infantBirthWeight = participant.CurrentAnthro.convertDecimaltoFractionWithLabel(True, participant.CurrentBirthAnthro.WeightLBS.Value, True)
                                             Else
-                                                currSuffix = "NA"
+                                                infantBirthWeight = "NA"
                                             End If
 
                                         End If
@@ -1107,15 +1104,15 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                                 Next
                                 line = New PrintSystemHelper.PrintLine
                                 line.Add(New PrintSystemHelper.PrintObject("Infant's Name:", fonts, Brushes.Black, (leftMargin)))
-                                line.Add(New PrintSystemHelper.PrintObject(currFirstName, fonts, Brushes.Black, (leftMargin + 1.2)))
+                                line.Add(New PrintSystemHelper.PrintObject(infantName, fonts, Brushes.Black, (leftMargin + 1.2)))
                                 line.Add(New PrintSystemHelper.PrintObject("DOB:", fonts, Brushes.Black, (leftMargin + 4.8)))
-                                line.Add(New PrintSystemHelper.PrintObject(currMI, fonts, Brushes.Black, (leftMargin + 5.7)))
+                                line.Add(New PrintSystemHelper.PrintObject(infantDOB, fonts, Brushes.Black, (leftMargin + 5.7)))
                                 lines.Add(line)
                                 line = New PrintSystemHelper.PrintLine
                                 line.Add(New PrintSystemHelper.PrintObject("Weeks Gestation:", fonts, Brushes.Black, (leftMargin)))
-                                line.Add(New PrintSystemHelper.PrintObject(currLastName.ToString, fonts, Brushes.Black, (leftMargin + 1.2)))
+                                line.Add(New PrintSystemHelper.PrintObject(infantWeeksGestation.ToString, fonts, Brushes.Black, (leftMargin + 1.2)))
                                 line.Add(New PrintSystemHelper.PrintObject("Birth Weight:", fonts, Brushes.Black, (leftMargin + 4.8)))
-                                line.Add(New PrintSystemHelper.PrintObject(currSuffix, fonts, Brushes.Black, (leftMargin + 5.7)))
+                                line.Add(New PrintSystemHelper.PrintObject(infantBirthWeight, fonts, Brushes.Black, (leftMargin + 5.7)))
 
                                 lines.Add(line)
 
@@ -1860,10 +1857,10 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
         If Not _presenter.CurrentPregnancy Is Nothing Then
 
 
-            Dim currFirstName As String
-            Dim currMI As String
-            Dim currSuffix As String
-            Dim currLastName As String
+            Dim infantName As String
+            Dim infantDOB As String
+            Dim infantBirthWeight As String
+            Dim infantWeeksGestation As String
 
             ' Infant details are rebuilt on every page call into _infName, _DOB,
             ' _weeksGestation and _birthWeight. These four lists stay index-aligned: one entry
@@ -1881,10 +1878,10 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                         Dim infBornCount As Integer = _presenter.CurrentPregnancy.cInfantBornList.Count
                         Dim currntInf As New ArrayList()
                         Dim infrName As String = inf.InfantFullName
-                        currFirstName = "NA"
-                        currMI = "NA"
-                        currSuffix = "NA"
-                        currLastName = "NA"
+                        infantName = "NA"
+                        infantDOB = "NA"
+                        infantBirthWeight = "NA"
+                        infantWeeksGestation = "NA"
 
                         For Each participant As ClinicServicesDataModule.Interface.BusinessEntities.cParticipant In _presenter.CurrentBenefitFamily.CurrentParticipants
                             ' Only family members whose participant type code is "I" (after
@@ -1896,17 +1893,17 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                                 Dim fullname As String = participant.FullNameFirstNameFirst
                                 If infrName = fullname Then
                                     If (infrName.Length > 50) Then
-                                        currFirstName = infrName.Substring(0, 50)
+                                        infantName = infrName.Substring(0, 50)
                                     Else
-                                        currFirstName = infrName
+                                        infantName = infrName
                                     End If
 
 
                                     If participant.BirthDtDate.HasValue Then
-                                        currMI = participant.BirthDtDate.Value.ToString("MM/dd/yyyy")
+                                        infantDOB = participant.BirthDtDate.Value.ToString("MM/dd/yyyy")
                                     Else
 
-                                        currMI = "NA"
+                                        infantDOB = "NA"
 
                                     End If
 
@@ -1932,15 +1929,15 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                                     End If
                                     If Not participant.CurrentBirthAnthro Is Nothing Then
                                         If participant.CurrentBirthAnthro.DiagnosedWeeksGestationNr.HasValue Then
-                                            currLastName = participant.CurrentBirthAnthro.DiagnosedWeeksGestationString
+                                            infantWeeksGestation = participant.CurrentBirthAnthro.DiagnosedWeeksGestationString
                                         Else
-                                            currLastName = participant.CurrentBirthAnthro.WeeksGestationString
+                                            infantWeeksGestation = participant.CurrentBirthAnthro.WeeksGestationString
                                         End If
 
                                         If participant.CurrentBirthAnthro.WeightLBS.HasValue Then
-                                            currSuffix = participant.CurrentAnthro.convertDecimaltoFractionWithLabel(True, participant.CurrentBirthAnthro.WeightLBS.Value, True)
+                                            infantBirthWeight = participant.CurrentAnthro.convertDecimaltoFractionWithLabel(True, participant.CurrentBirthAnthro.WeightLBS.Value, True)
                                         Else
-                                            currSuffix = "NA"
+                                            infantBirthWeight = "NA"
                                         End If
 
                                     End If
@@ -1950,10 +1947,10 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                             End If
                         Next
 
-                        _infName.Add(currFirstName)
-                        _DOB.Add(currMI)
-                        _weeksGestation.Add(currLastName)
-                        _birthWeight.Add(currSuffix)
+                        _infName.Add(infantName)
+                        _DOB.Add(infantDOB)
+                        _weeksGestation.Add(infantWeeksGestation)
+                        _birthWeight.Add(infantBirthWeight)
 
                     Next
                 End If
