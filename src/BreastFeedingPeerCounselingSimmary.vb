@@ -551,9 +551,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                 ' Contacts are shown newest first, from a separate sorted list, so the
                 ' pregnancy's list keeps its order.
                 sortedcontactList.SortList("ContactDt", System.ComponentModel.ListSortDirection.Descending)
-                Dim DirectorServicesContentList As New ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCDocType)
-
-                DirectorServicesContentList = _presenter.SACSDataset
+                Dim bfpcDocTypes As ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCDocType) = _presenter.SACSDataset
 
                 For Each contact As ClinicServicesDataModule.Interface.BusinessEntities.cBFPCContact In sortedcontactList
 
@@ -565,10 +563,10 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                     If contact.cBFPCDocumentationList.Count > 0 Then
 
                         For Each doc As ClinicServicesDataModule.Interface.BusinessEntities.cBFPCDocumentation In contact.cBFPCDocumentationList
-                            For Each CSDoc As TALMEBEX.BFPCController.Interface.BusinessEntities.cBFPCDocType In DirectorServicesContentList
-                                If (CSDoc.ID = doc.BFPCT_ID) Then
-                                    doc.NameOfDoc = CSDoc.NameWithYield
-                                    contact.BFTopics.Add(CSDoc.NameWithYield.ToString)
+                            For Each docType As TALMEBEX.BFPCController.Interface.BusinessEntities.cBFPCDocType In bfpcDocTypes
+                                If (docType.ID = doc.BFPCT_ID) Then
+                                    doc.NameOfDoc = docType.NameWithYield
+                                    contact.BFTopics.Add(docType.NameWithYield.ToString)
                                 End If
                             Next
                         Next
@@ -1219,10 +1217,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                 If contactIndex = -1 Then
                     contactIndex = 0
                 End If
-                Dim DirectorServicesContentList As New ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCDocType)
-
-
-                DirectorServicesContentList = _presenter.SACSDataset
+                Dim bfpcDocTypes As ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCDocType) = _presenter.SACSDataset
 
                 While contactIndex <= (sortedcontactList.Count - 1)
 
@@ -1236,10 +1231,10 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                     If contact.cBFPCDocumentationList.Count > 0 Then
 
                         For Each doc As ClinicServicesDataModule.Interface.BusinessEntities.cBFPCDocumentation In contact.cBFPCDocumentationList
-                            For Each CSDoc As TALMEBEX.BFPCController.Interface.BusinessEntities.cBFPCDocType In DirectorServicesContentList
-                                If (CSDoc.ID = doc.BFPCT_ID) Then
-                                    doc.NameOfDoc = CSDoc.NameWithYield
-                                    contact.BFTopics.Add(CSDoc.NameWithYield.ToString)
+                            For Each docType As TALMEBEX.BFPCController.Interface.BusinessEntities.cBFPCDocType In bfpcDocTypes
+                                If (docType.ID = doc.BFPCT_ID) Then
+                                    doc.NameOfDoc = docType.NameWithYield
+                                    contact.BFTopics.Add(docType.NameWithYield.ToString)
                                 End If
                             Next
                         Next
@@ -1985,8 +1980,8 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
         Dim footerXPos As Single = 3
         Dim footerYPos As Single = footerTextHeight - 0.5
 
-        Dim H1 As New ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCDocType)
-        Dim Prenatal As New ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCDocType)
+        Dim prenatal As New ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCDocType)
+        Dim bfpcDocTypes As ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCDocType)
         Dim postnatal As New ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCDocType)
         If _presenter.HeaderImage IsNot Nothing Then
             ImageHeight = CSng(_presenter.HeaderImage.Height / 100)
@@ -2225,25 +2220,25 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
 
                     ' Topic lists are rebuilt from SACSDataset on every page call. Only rows
                     ' with Status "A" are kept. DocTypeCd "POST" goes to the postpartum list,
-                    ' and every other active type goes to the prenatal list (H1).
-                    Prenatal = _presenter.SACSDataset
-                    For Each currPrntl As BFPCController.Interface.BusinessEntities.cBFPCDocType In Prenatal
-                        If currPrntl.Status = "A" Then
-                            If currPrntl.DocTypeCd = "POST" Then
-                                postnatal.Add(DirectCast(currPrntl, BFPCController.Interface.BusinessEntities.cBFPCDocType))
+                    ' and every other active type goes to the prenatal list.
+                    bfpcDocTypes = _presenter.SACSDataset
+                    For Each docType As BFPCController.Interface.BusinessEntities.cBFPCDocType In bfpcDocTypes
+                        If docType.Status = "A" Then
+                            If docType.DocTypeCd = "POST" Then
+                                postnatal.Add(docType)
                             Else
-                                H1.Add(DirectCast(currPrntl, BFPCController.Interface.BusinessEntities.cBFPCDocType))
+                                prenatal.Add(docType)
                             End If
                         End If
                     Next
 
-                    If Not H1 Is Nothing Then
-                        If H1.Count > 0 Then
+                    If Not prenatal Is Nothing Then
+                        If prenatal.Count > 0 Then
 
-                            For Each currH1 As BFPCController.Interface.BusinessEntities.cBFPCDocType In H1
-                                If currH1.NameWithYield.ToString() <> String.Empty Then
-                                    If H1.IndexOf(currH1) >= preval Then
-                                        preval = H1.IndexOf(currH1)
+                            For Each currPrenatal As BFPCController.Interface.BusinessEntities.cBFPCDocType In prenatal
+                                If currPrenatal.NameWithYield.ToString() <> String.Empty Then
+                                    If prenatal.IndexOf(currPrenatal) >= preval Then
+                                        preval = prenatal.IndexOf(currPrenatal)
 
                                         ' Topics reserve 0.638834596, four times the
                                         ' 0.159708649 step. That is twice what a contact code
@@ -2283,7 +2278,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                                         g.DrawRectangle(Pens.Black, leftMargin * 72, headerHeight * 72, 10, 10)
                                         g.PageUnit = GraphicsUnit.Inch
 
-                                        g.DrawString(currH1.NameWithYield, f, Brushes.Black, leftMargin + 0.2, headerHeight)
+                                        g.DrawString(currPrenatal.NameWithYield, f, Brushes.Black, leftMargin + 0.2, headerHeight)
                                         headerHeight = headerHeight + f.GetHeight(e.Graphics)
                                     End If
                                 End If
@@ -2301,17 +2296,17 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                 ' because that block is skipped once _currPost is nonzero. The postpartum list
                 ' is still needed on those later pages. Both lists are cleared first so that
                 ' rows added above are not counted twice.
-                Prenatal = _presenter.SACSDataset
+                bfpcDocTypes = _presenter.SACSDataset
 
                 postnatal.Clear()
-                H1.Clear()
-                For Each currPrntl As BFPCController.Interface.BusinessEntities.cBFPCDocType In Prenatal
+                prenatal.Clear()
+                For Each docType As BFPCController.Interface.BusinessEntities.cBFPCDocType In bfpcDocTypes
 
-                    If currPrntl.Status = "A" Then
-                        If currPrntl.DocTypeCd = "POST" Then
-                            postnatal.Add(DirectCast(currPrntl, BFPCController.Interface.BusinessEntities.cBFPCDocType))
+                    If docType.Status = "A" Then
+                        If docType.DocTypeCd = "POST" Then
+                            postnatal.Add(docType)
                         Else
-                            H1.Add(DirectCast(currPrntl, BFPCController.Interface.BusinessEntities.cBFPCDocType))
+                            prenatal.Add(docType)
                         End If
                     End If
 
@@ -2506,8 +2501,8 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
         visittotalpageno = 1
         Dim charCount As Decimal = 2.79854369D
 
-        Dim Labs As New ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCDocType)
-        Dim H1 As New ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCDocType)
+        Dim bfpcDocTypes As ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCDocType)
+        Dim prenatal As New ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCDocType)
         Dim postnatal As New ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCDocType)
         If Not _presenter.CurrentPregnancy Is Nothing AndAlso _presenter.CurrentPregnancy.cInfantBornList.Count > 0 Then
             For Each infant As ClinicServicesDataModule.Interface.BusinessEntities.cInfantBorn In _presenter.CurrentPregnancy.cInfantBornList
@@ -2545,24 +2540,24 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
 
         charCount = Convert.ToDouble(charCount) + 0.159708649
         charCount = Convert.ToDouble(charCount) + 0.159708649
-        Labs = _presenter.SACSDataset
-        For Each currPrntl As BFPCController.Interface.BusinessEntities.cBFPCDocType In Labs
+        bfpcDocTypes = _presenter.SACSDataset
+        For Each docType As BFPCController.Interface.BusinessEntities.cBFPCDocType In bfpcDocTypes
 
-            If currPrntl.Status = "A" Then
-                If currPrntl.DocTypeCd = "POST" Then
-                    postnatal.Add(DirectCast(currPrntl, BFPCController.Interface.BusinessEntities.cBFPCDocType))
+            If docType.Status = "A" Then
+                If docType.DocTypeCd = "POST" Then
+                    postnatal.Add(docType)
                 Else
-                    H1.Add(DirectCast(currPrntl, BFPCController.Interface.BusinessEntities.cBFPCDocType))
+                    prenatal.Add(docType)
                 End If
             End If
 
 
         Next
-        If Not H1 Is Nothing Then
-            If H1.Count > 0 Then
+        If Not prenatal Is Nothing Then
+            If prenatal.Count > 0 Then
 
-                For Each currH1 As BFPCController.Interface.BusinessEntities.cBFPCDocType In H1
-                    If currH1.NameWithYield.ToString() <> String.Empty Then
+                For Each currPrenatal As BFPCController.Interface.BusinessEntities.cBFPCDocType In prenatal
+                    If currPrenatal.NameWithYield.ToString() <> String.Empty Then
                         ' Topics are tested with the larger 0.638834596 reserve, the same one
                         ' the form uses before drawing a topic.
                         If (Convert.ToDouble(charCount) + 0.638834596) > 9.3 Then
