@@ -1648,39 +1648,39 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
     ''' </summary>
     Public Function GetTotalPages(ByVal currPreg As ClinicServicesDataModule.Interface.BusinessEntities.cPregnancy) As Int16
         nPageNo = 1
-        Dim charCount As Decimal = 2.79854369D
+        Dim runningHeight As Decimal = 2.79854369D
         If Not currPreg Is Nothing Then
 
 
             If _presenter.CurrentPregnancy.cInfantBornList.Count > 0 Then
                 For Each infant As ClinicServicesDataModule.Interface.BusinessEntities.cInfantBorn In _presenter.CurrentPregnancy.cInfantBornList
-                    If (Convert.ToDouble(charCount) + 0.319417298) > 9.3 Then
-                        charCount = 2
+                    If (runningHeight + 0.319417298) > 9.3 Then
+                        runningHeight = 2
                         nPageNo += 1
                     End If
-                    charCount = Convert.ToDouble(charCount) + 0.159708649
-                    charCount = Convert.ToDouble(charCount) + 0.159708649
-                    charCount = Convert.ToDouble(charCount) + 0.159708649
+                    runningHeight = runningHeight + 0.159708649
+                    runningHeight = runningHeight + 0.159708649
+                    runningHeight = runningHeight + 0.159708649
                 Next
 
             Else
-                charCount = Convert.ToDouble(charCount) + 0.159708649
-                charCount = Convert.ToDouble(charCount) + 0.159708649
+                runningHeight = runningHeight + 0.159708649
+                runningHeight = runningHeight + 0.159708649
             End If
 
-            charCount = Convert.ToDouble(charCount) + 0.638834596
+            runningHeight = runningHeight + 0.638834596
 
             If _presenter.CurrentPregnancy.cBreastPumpList.Count > 0 Then
                 For Each breastpump As ClinicServicesDataModule.Interface.BusinessEntities.cBreastPump In _presenter.CurrentPregnancy.cBreastPumpList
-                    If (Convert.ToDouble(charCount) + 0.319417298) > 9.3 Then
+                    If (runningHeight + 0.319417298) > 9.3 Then
                         nPageNo += 1
-                        charCount = 2
+                        runningHeight = 2
                     End If
-                    charCount = Convert.ToDouble(charCount) + 0.319417298
+                    runningHeight = runningHeight + 0.319417298
                 Next
 
             Else
-                charCount = Convert.ToDouble(charCount) + 0.319417298
+                runningHeight = runningHeight + 0.319417298
             End If
             For Each contact As ClinicServicesDataModule.Interface.BusinessEntities.cBFPCContact In currPreg.cBFPCContactList
 
@@ -1738,7 +1738,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                         Else
                             CntTopicsData.Height = 12
                         End If
-                        charCount = Convert.ToDouble(charCount) + 0.159708649 * (CntTopicsData.Height / 12)
+                        runningHeight = runningHeight + 0.159708649 * (CntTopicsData.Height / 12)
                     ElseIf x = 3 Then
                         Dim BFlist As New Label()
                         AddHandler BFlist.Resize, AddressOf ResizeValue
@@ -1761,7 +1761,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                         Else
                             BFlist.Height = 12
                         End If
-                        charCount = Convert.ToDouble(charCount) + 0.159708649 * (BFlist.Height / 12)
+                        runningHeight = runningHeight + 0.159708649 * (BFlist.Height / 12)
                     ElseIf x = 4 Then
                         Dim BFlist1 As New Label()
                         BFlist1.AutoSize = True
@@ -1783,9 +1783,9 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                         Else
                             BFlist1.Height = 12
                         End If
-                        charCount = Convert.ToDouble(charCount) + 0.159708649 * (BFlist1.Height / 12)
+                        runningHeight = runningHeight + 0.159708649 * (BFlist1.Height / 12)
                     Else
-                        charCount = Convert.ToDouble(charCount) + 0.159708649
+                        runningHeight = runningHeight + 0.159708649
                     End If
 
                     x = x + 1
@@ -1793,7 +1793,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
 
                 ' Notes add height / 12 steps, and the note label uses 20 px per line. One
                 ' note line therefore adds 0.159708649 × 20 / 12 = 0.266181082.
-                charCount = Convert.ToDouble(charCount) + 0.159708649 * (PrenatalNotesData.Height / 12)
+                runningHeight = runningHeight + 0.159708649 * (PrenatalNotesData.Height / 12)
             Next
         End If
         Return nPageNo
@@ -2499,7 +2499,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
     Public Function GetTotpages()
 
         visittotalpageno = 1
-        Dim charCount As Decimal = 2.79854369D
+        Dim runningHeight As Decimal = 2.79854369D
 
         Dim bfpcDocTypes As ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCDocType)
         Dim prenatal As New ClientList(Of BFPCController.Interface.BusinessEntities.cBFPCDocType)
@@ -2509,19 +2509,19 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                 ' An infant reserves two steps (0.319417298) but consumes three (0.479125947).
                 ' With one infant, the height goes from 2.79854369 to 3.277669637, then to
                 ' 3.916504233 after the 0.638834596 added below.
-                If (Convert.ToDouble(charCount) + 0.319417298) > 9.3 Then
+                If (runningHeight + 0.319417298) > 9.3 Then
                     visittotalpageno += 1
-                    charCount = 2
+                    runningHeight = 2
                 End If
-                charCount = Convert.ToDouble(charCount) + 0.159708649
-                charCount = Convert.ToDouble(charCount) + 0.159708649
-                charCount = Convert.ToDouble(charCount) + 0.159708649
+                runningHeight = runningHeight + 0.159708649
+                runningHeight = runningHeight + 0.159708649
+                runningHeight = runningHeight + 0.159708649
             Next
         Else
-            charCount = Convert.ToDouble(charCount) + 0.159708649
-            charCount = Convert.ToDouble(charCount) + 0.159708649
+            runningHeight = runningHeight + 0.159708649
+            runningHeight = runningHeight + 0.159708649
         End If
-        charCount = Convert.ToDouble(charCount) + 0.638834596
+        runningHeight = runningHeight + 0.638834596
 
         Dim contcd As CodeController.Interface.BusinessEntities.cCode
 
@@ -2529,17 +2529,17 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
             If contcd.LongDc.ToString() <> String.Empty Then
                 ' Each contact code with non-empty LongDc adds two steps, 0.319417298. Codes
                 ' with empty text are skipped, as they are on the form.
-                If (Convert.ToDouble(charCount) + 0.319417298) > 9.3 Then
+                If (runningHeight + 0.319417298) > 9.3 Then
                     visittotalpageno += 1
-                    charCount = 2
+                    runningHeight = 2
                 End If
-                charCount = Convert.ToDouble(charCount) + 0.159708649
-                charCount = Convert.ToDouble(charCount) + 0.159708649
+                runningHeight = runningHeight + 0.159708649
+                runningHeight = runningHeight + 0.159708649
             End If
         Next
 
-        charCount = Convert.ToDouble(charCount) + 0.159708649
-        charCount = Convert.ToDouble(charCount) + 0.159708649
+        runningHeight = runningHeight + 0.159708649
+        runningHeight = runningHeight + 0.159708649
         bfpcDocTypes = _presenter.SACSDataset
         For Each docType As BFPCController.Interface.BusinessEntities.cBFPCDocType In bfpcDocTypes
 
@@ -2560,59 +2560,59 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                     If currPrenatal.NameWithYield.ToString() <> String.Empty Then
                         ' Topics are tested with the larger 0.638834596 reserve, the same one
                         ' the form uses before drawing a topic.
-                        If (Convert.ToDouble(charCount) + 0.638834596) > 9.3 Then
+                        If (runningHeight + 0.638834596) > 9.3 Then
                             visittotalpageno += 1
-                            charCount = 2
+                            runningHeight = 2
                         End If
-                        charCount = Convert.ToDouble(charCount) + 0.159708649
-                        charCount = Convert.ToDouble(charCount) + 0.159708649
+                        runningHeight = runningHeight + 0.159708649
+                        runningHeight = runningHeight + 0.159708649
                     End If
                 Next
             End If
         End If
-        charCount = Convert.ToDouble(charCount) + 0.159708649
-        charCount = Convert.ToDouble(charCount) + 0.159708649
+        runningHeight = runningHeight + 0.159708649
+        runningHeight = runningHeight + 0.159708649
         If Not postnatal Is Nothing Then
             If postnatal.Count > 0 Then
                 For Each currPost As BFPCController.Interface.BusinessEntities.cBFPCDocType In postnatal
                     If currPost.NameWithYield.ToString() <> String.Empty Then
 
-                        If (Convert.ToDouble(charCount) + 0.638834596) > 9.3 Then
+                        If (runningHeight + 0.638834596) > 9.3 Then
                             visittotalpageno += 1
-                            charCount = 2
+                            runningHeight = 2
                         End If
-                        charCount = Convert.ToDouble(charCount) + 0.159708649
-                        charCount = Convert.ToDouble(charCount) + 0.159708649
+                        runningHeight = runningHeight + 0.159708649
+                        runningHeight = runningHeight + 0.159708649
                     End If
                 Next
             End If
         End If
-        charCount = Convert.ToDouble(charCount) + 0.159708649
-        charCount = Convert.ToDouble(charCount) + 0.159708649
+        runningHeight = runningHeight + 0.159708649
+        runningHeight = runningHeight + 0.159708649
         Dim x As Integer = 0
         ' These are the five note lines, each tested with a two-step reserve and adding two
         ' steps, as on the form.
         For x = 0 To 4
 
-            If (Convert.ToDouble(charCount) + 0.319417298) > 9.3 Then
+            If (runningHeight + 0.319417298) > 9.3 Then
                 visittotalpageno += 1
-                charCount = 2
+                runningHeight = 2
             End If
-            charCount = Convert.ToDouble(charCount) + 0.159708649
-            charCount = Convert.ToDouble(charCount) + 0.159708649
+            runningHeight = runningHeight + 0.159708649
+            runningHeight = runningHeight + 0.159708649
 
 
         Next
 
         ' The closing lines add four steps after one last page test.
-        If (Convert.ToDouble(charCount) + 0.319417298) > 9.3 Then
+        If (runningHeight + 0.319417298) > 9.3 Then
             visittotalpageno += 1
-            charCount = 2
+            runningHeight = 2
         End If
-        charCount = Convert.ToDouble(charCount) + 0.159708649
-        charCount = Convert.ToDouble(charCount) + 0.159708649
-        charCount = Convert.ToDouble(charCount) + 0.159708649
-        charCount = Convert.ToDouble(charCount) + 0.159708649
+        runningHeight = runningHeight + 0.159708649
+        runningHeight = runningHeight + 0.159708649
+        runningHeight = runningHeight + 0.159708649
+        runningHeight = runningHeight + 0.159708649
 
         Return visittotalpageno
 
