@@ -26,7 +26,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
     Dim _weeksGestation As New ArrayList
     Dim _birthWeight As New ArrayList
     Private _pnlSize As Size
-    Private _pnlWeight As Integer
+    Private _pnlHeight As Integer
     Private _bfpcname As String
     ''' <summary>
     ''' Set once the summary pages are built for the current job, and cleared by the print
@@ -98,7 +98,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
         End Set
     End Property
     ''' <summary>
-    ''' OnViewReady runs before the base OnLoad. _pnlWeight is assigned only in BindData and the
+    ''' OnViewReady runs before the base OnLoad. _pnlHeight is assigned only in BindData and the
     ''' scroll handler. The scroll range set below is the close-area position only if BindData
     ''' has already run by this point; otherwise it is 0.
     ''' </summary>
@@ -111,14 +111,14 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
         ' The fixed 1800 px height replaces the designer's 598 px client height.
         Dim formHeight As Integer = 1800
         Me.Height = formHeight
-        VScrollBar1.Maximum = _pnlWeight
+        VScrollBar1.Maximum = _pnlHeight
 
     End Sub
     ''' <summary>
     ''' Fills the participant header, then builds the infant, equipment and contact sections as
     ''' labels added to pnlContact at computed positions. YValue and YContactCT are the first
     ''' and second row of the block being laid out, and both move down after each block. It also
-    ''' records _bfpcname and _bFPCAdd for the printouts, and _pnlWeight for the scroll range.
+    ''' records _bfpcname and _bFPCAdd for the printouts, and _pnlHeight for the scroll range.
     ''' </summary>
     Public Sub BindData() Implements IBFPCSummaryPopup.BindData
         Dim infantWeeksGestation As String = "NA"
@@ -468,10 +468,10 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                     ' history: the entry whose ID equals SIIHIssued_ID supplies SII_ID. The
                     ' loop does not stop at a match, so the last matching entry wins. A pump
                     ' without SIIHIssued_ID matches nothing.
-                    For Each invhistroy As ClinicServicesDataModule.Interface.BusinessEntities.cSerializedInventoryItemHistory In _presenter.Participant.cSerializedInventoryItemHistoryList
+                    For Each invHistory As ClinicServicesDataModule.Interface.BusinessEntities.cSerializedInventoryItemHistory In _presenter.Participant.cSerializedInventoryItemHistoryList
                         If breastpump.SIIHIssued_ID IsNot Nothing Then
-                            If breastpump.SIIHIssued_ID.Value = invhistroy.ID Then
-                                SerItem_ID = invhistroy.SII_ID
+                            If breastpump.SIIHIssued_ID.Value = invHistory.ID Then
+                                SerItem_ID = invHistory.SII_ID
                             End If
                         End If
                     Next
@@ -599,8 +599,8 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                     Dim InfCurrWeightData As New Label
                     Dim CntTopicsLable As New Label
                     Dim CntTopicsData As New Label
-                    Dim PrenatalNotesLabel As New Label
-                    Dim PrenatalNotesData As New Label
+                    Dim NotesLabel As New Label
+                    Dim NotesData As New Label
                     Dim BFPCLabel As New Label
                     Dim BFPCName As New Label
                     Dim classLine1 As New Label()
@@ -636,15 +636,15 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
 
 
                     Dim BFPCvalue As Integer = 310
-                    BFPCName.Text = "BF PC:"
-                    BFPCName.Size = New Drawing.Size(40, 20)
-                    BFPCName.Location = New System.Drawing.Point(BFPCvalue, YValue + 12)
-                    pnlContact.Controls.Add(BFPCName)
-
-                    BFPCLabel.Text = _BFPC
-                    BFPCLabel.Size = New Drawing.Size(200, 20)
-                    BFPCLabel.Location = New System.Drawing.Point(BFPCvalue + 40, YValue + 12)
+                    BFPCLabel.Text = "BF PC:"
+                    BFPCLabel.Size = New Drawing.Size(40, 20)
+                    BFPCLabel.Location = New System.Drawing.Point(BFPCvalue, YValue + 12)
                     pnlContact.Controls.Add(BFPCLabel)
+
+                    BFPCName.Text = _BFPC
+                    BFPCName.Size = New Drawing.Size(200, 20)
+                    BFPCName.Location = New System.Drawing.Point(BFPCvalue + 40, YValue + 12)
+                    pnlContact.Controls.Add(BFPCName)
 
                     YContactCT = YContactCT + 25
 
@@ -771,45 +771,45 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
 
                     YContactCT = YContactCT + CntTopicsData.Height
 
-                    PrenatalNotesLabel.Text = "Notes:"
-                    PrenatalNotesLabel.TextAlign = System.Drawing.ContentAlignment.MiddleRight
-                    PrenatalNotesLabel.Size = New Drawing.Size(120, 20)
-                    PrenatalNotesLabel.Location = New System.Drawing.Point(XValue, YContactCT)
+                    NotesLabel.Text = "Notes:"
+                    NotesLabel.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+                    NotesLabel.Size = New Drawing.Size(120, 20)
+                    NotesLabel.Location = New System.Drawing.Point(XValue, YContactCT)
 
-                    pnlContact.Controls.Add(PrenatalNotesLabel)
-                    AddHandler PrenatalNotesData.Resize, AddressOf ResizeValue
+                    pnlContact.Controls.Add(NotesLabel)
+                    AddHandler NotesData.Resize, AddressOf ResizeValue
 
-                    PrenatalNotesData.AutoSize = True
+                    NotesData.AutoSize = True
 
                     ' Line breaks become spaces, so one measured width stands for the whole
                     ' note. Notes use 20 px per line, where other rows use 18.
-                    PrenatalNotesData.Text = contact.NotesNull.Replace(vbNewLine, " ")
+                    NotesData.Text = contact.NotesNull.Replace(vbNewLine, " ")
 
-                    PrenatalNotesData.TextAlign = System.Drawing.ContentAlignment.TopLeft
+                    NotesData.TextAlign = System.Drawing.ContentAlignment.TopLeft
                     Dim g3 As Drawing.Graphics, myFont3 As New System.Drawing.Font("Tahoma", 8, FontStyle.Regular), c3 As New Drawing.SizeF(0, 0)
 
-                    g3 = PrenatalNotesData.CreateGraphics()
+                    g3 = NotesData.CreateGraphics()
                     c3 = g3.MeasureString(contact.NotesNull.Replace(vbNewLine, " "), myFont3)
                     g3.Dispose()
                     myFont3.Dispose()
-                    PrenatalNotesData.AutoSize = False
+                    NotesData.AutoSize = False
 
-                    PrenatalNotesData.Width = 400
+                    NotesData.Width = 400
 
                     Dim iCount3 As Decimal
-                    iCount3 = c3.Width / PrenatalNotesData.Width
+                    iCount3 = c3.Width / NotesData.Width
                     If (iCount3 > 0) Then
 
-                        PrenatalNotesData.Height = CInt(Math.Ceiling(iCount3) * 20)
+                        NotesData.Height = CInt(Math.Ceiling(iCount3) * 20)
 
                     Else
-                        PrenatalNotesData.Height = 20
+                        NotesData.Height = 20
                     End If
-                    PrenatalNotesData.Location = New Point(XFullNameValue + 120, YContactCT)
-                    pnlContact.Controls.Add(PrenatalNotesData)
+                    NotesData.Location = New Point(XFullNameValue + 120, YContactCT)
+                    pnlContact.Controls.Add(NotesData)
 
                     ' A 15 px gap follows the notes before the next contact's divider.
-                    YContactCT = YContactCT + (PrenatalNotesData.Height + 15)
+                    YContactCT = YContactCT + (NotesData.Height + 15)
 
 
                 Next
@@ -819,12 +819,12 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
 
         End If
 
-        Dim btnCP As New Panel
-        ' btnCP is added to the form itself, not to pnlContact. Its Y becomes _pnlWeight, the
+        Dim pnlClose As New Panel
+        ' pnlClose is added to the form itself, not to pnlContact. Its Y becomes _pnlHeight, the
         ' value OnLoad uses as the scroll bar's Maximum.
-        btnCP.Location = New System.Drawing.Point(100, (YContactCT) + 38)
-        btnCP.Size = New System.Drawing.Size(500, 30)
-        Controls.Add(btnCP)
+        pnlClose.Location = New System.Drawing.Point(100, (YContactCT) + 38)
+        pnlClose.Size = New System.Drawing.Size(500, 30)
+        Controls.Add(pnlClose)
 
         Dim btnClose As New Button()
         AddHandler btnClose.Click, AddressOf CloseSummary
@@ -835,7 +835,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
 
         pnlContact.Controls.Add(btnClose)
 
-        _pnlWeight = btnCP.Location.Y
+        _pnlHeight = pnlClose.Location.Y
 
 
     End Sub
@@ -908,7 +908,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
         Return String.Join(delim, CType(ar.ToArray(GetType(String)), String()))
     End Function
     Private Sub VScrollBar1_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles VScrollBar1.Scroll
-        _pnlWeight = VScrollBar1.Maximum
+        _pnlHeight = VScrollBar1.Maximum
         pScrollForm()
     End Sub
 
@@ -1158,12 +1158,12 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                             Dim ReadonlySerializedInvItem As New OperationController.Interface.BusinessEntities.cSerializedInventoryItemReadOnly
                             Dim SerItem_ID As New Guid
                             SerItem_ID = Nothing
-                            For Each invhistroy As ClinicServicesDataModule.Interface.BusinessEntities.cSerializedInventoryItemHistory In _presenter.Participant.cSerializedInventoryItemHistoryList
+                            For Each invHistory As ClinicServicesDataModule.Interface.BusinessEntities.cSerializedInventoryItemHistory In _presenter.Participant.cSerializedInventoryItemHistoryList
                                 ' A Nothing SIIHIssued_ID makes this comparison Nothing, which
                                 ' If treats as False, so an unissued pump matches no history
                                 ' entry.
-                                If breastpump.SIIHIssued_ID = invhistroy.ID Then
-                                    SerItem_ID = invhistroy.SII_ID
+                                If breastpump.SIIHIssued_ID = invHistory.ID Then
+                                    SerItem_ID = invHistory.SII_ID
                                 End If
                             Next
                             ReadonlySerializedInvItem = _presenter.CurrentSerializedInventory(SerItem_ID)
@@ -1684,31 +1684,31 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
             End If
             For Each contact As ClinicServicesDataModule.Interface.BusinessEntities.cBFPCContact In currPreg.cBFPCContactList
 
-                Dim PrenatalNotesData As New Label
+                Dim NotesData As New Label
 
-                PrenatalNotesData.AutoSize = True
+                NotesData.AutoSize = True
 
-                PrenatalNotesData.Text = contact.NotesNull.Replace(vbNewLine, " ")
+                NotesData.Text = contact.NotesNull.Replace(vbNewLine, " ")
 
                 Dim g3 As Drawing.Graphics, myFont3 As New System.Drawing.Font("Tahoma", 8, FontStyle.Regular), c3 As New Drawing.SizeF(0, 0)
 
-                g3 = PrenatalNotesData.CreateGraphics()
-                c3 = g3.MeasureString(PrenatalNotesData.Text, myFont3)
-                PrenatalNotesData.AutoSize = False
+                g3 = NotesData.CreateGraphics()
+                c3 = g3.MeasureString(NotesData.Text, myFont3)
+                NotesData.AutoSize = False
 
-                PrenatalNotesData.Width = 440
+                NotesData.Width = 440
 
                 Dim iCount3 As Integer
                 ' iCount3 is an Integer from CInt, which rounds to the nearest whole number
                 ' with ties to even. At a width of 440, a note measuring 660 px gives 1.5 → 2
                 ' lines. A note under 220 px gives 0 and falls back to a height of 20.
-                iCount3 = CInt(c3.Width / PrenatalNotesData.Width)
+                iCount3 = CInt(c3.Width / NotesData.Width)
                 If (iCount3 > 0) Then
 
-                    PrenatalNotesData.Height = CInt(Math.Ceiling(iCount3) * 20)
+                    NotesData.Height = CInt(Math.Ceiling(iCount3) * 20)
 
                 Else
-                    PrenatalNotesData.Height = 20
+                    NotesData.Height = 20
                 End If
                 Dim x As Integer = 0
                 ' Each contact adds six rows. Rows 0 to 2 add one step each, row 3 the infant
@@ -1740,50 +1740,50 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                         End If
                         runningHeight = runningHeight + 0.159708649 * (CntTopicsData.Height / 12)
                     ElseIf x = 3 Then
-                        Dim BFlist As New Label()
-                        AddHandler BFlist.Resize, AddressOf ResizeValue
-                        BFlist.AutoSize = True
-                        BFlist.Text = ArrayListToString(_infCurrAge, ",")
+                        Dim InfCurrAgeData As New Label()
+                        AddHandler InfCurrAgeData.Resize, AddressOf ResizeValue
+                        InfCurrAgeData.AutoSize = True
+                        InfCurrAgeData.Text = ArrayListToString(_infCurrAge, ",")
                         Dim g As Drawing.Graphics, myFont As New System.Drawing.Font("Tahoma", 8, FontStyle.Regular), c As New Drawing.SizeF(0, 0)
 
-                        g = BFlist.CreateGraphics()
-                        c = g.MeasureString(BFlist.Text, myFont)
-                        BFlist.AutoSize = False
+                        g = InfCurrAgeData.CreateGraphics()
+                        c = g.MeasureString(InfCurrAgeData.Text, myFont)
+                        InfCurrAgeData.AutoSize = False
 
-                        BFlist.Width = 440
+                        InfCurrAgeData.Width = 440
 
                         Dim iCount As Decimal
-                        iCount = c.Width / BFlist.Width
+                        iCount = c.Width / InfCurrAgeData.Width
                         If (iCount > 0) Then
 
-                            BFlist.Height = CInt(Math.Ceiling(iCount) * 12)
+                            InfCurrAgeData.Height = CInt(Math.Ceiling(iCount) * 12)
 
                         Else
-                            BFlist.Height = 12
+                            InfCurrAgeData.Height = 12
                         End If
-                        runningHeight = runningHeight + 0.159708649 * (BFlist.Height / 12)
+                        runningHeight = runningHeight + 0.159708649 * (InfCurrAgeData.Height / 12)
                     ElseIf x = 4 Then
-                        Dim BFlist1 As New Label()
-                        BFlist1.AutoSize = True
-                        BFlist1.Text = ArrayListToString(_infCurrWeight, ",")
+                        Dim InfCurrWeightData As New Label()
+                        InfCurrWeightData.AutoSize = True
+                        InfCurrWeightData.Text = ArrayListToString(_infCurrWeight, ",")
                         Dim g1 As Drawing.Graphics, myFont1 As New System.Drawing.Font("Tahoma", 8, FontStyle.Regular), c1 As New Drawing.SizeF(0, 0)
 
-                        g1 = BFlist1.CreateGraphics()
-                        c1 = g1.MeasureString(BFlist1.Text, myFont1)
-                        BFlist1.AutoSize = False
+                        g1 = InfCurrWeightData.CreateGraphics()
+                        c1 = g1.MeasureString(InfCurrWeightData.Text, myFont1)
+                        InfCurrWeightData.AutoSize = False
 
-                        BFlist1.Width = 440
+                        InfCurrWeightData.Width = 440
 
                         Dim iCount1 As Decimal
-                        iCount1 = c1.Width / BFlist1.Width
+                        iCount1 = c1.Width / InfCurrWeightData.Width
                         If (iCount1 > 0) Then
 
-                            BFlist1.Height = CInt(Math.Ceiling(iCount1) * 12)
+                            InfCurrWeightData.Height = CInt(Math.Ceiling(iCount1) * 12)
 
                         Else
-                            BFlist1.Height = 12
+                            InfCurrWeightData.Height = 12
                         End If
-                        runningHeight = runningHeight + 0.159708649 * (BFlist1.Height / 12)
+                        runningHeight = runningHeight + 0.159708649 * (InfCurrWeightData.Height / 12)
                     Else
                         runningHeight = runningHeight + 0.159708649
                     End If
@@ -1793,7 +1793,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
 
                 ' Notes add height / 12 steps, and the note label uses 20 px per line. One
                 ' note line therefore adds 0.159708649 × 20 / 12 = 0.266181082.
-                runningHeight = runningHeight + 0.159708649 * (PrenatalNotesData.Height / 12)
+                runningHeight = runningHeight + 0.159708649 * (NotesData.Height / 12)
             Next
         End If
         Return nPageNo
