@@ -109,8 +109,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
         Me.HScroll = True
         barBaseStatus.Hide()
         ' The fixed 1800 px height replaces the designer's 598 px client height.
-        Dim formHeight As Integer = 1800
-        Me.Height = formHeight
+        Me.Height = 1800
         VScrollBar1.Maximum = _pnlHeight
 
     End Sub
@@ -148,8 +147,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
         lblLAClinicData.Text = _presenter.CurrentFFLAID.ToString() & "-" & _presenter.CurrentFFClinicID
         lblFamilyIDData.Text = _presenter.CurrentBenefitFamily.FFFamilyID
 
-        Dim bfpcReadonlyList As New ClientList(Of TALMEBEX.BFPCController.Interface.BusinessEntities.cBFPCReadOnly)
-        bfpcReadonlyList = _presenter.GetBFPC(_presenter.CurrentLAID)
+        Dim bfpcReadonlyList As ClientList(Of TALMEBEX.BFPCController.Interface.BusinessEntities.cBFPCReadOnly) = _presenter.GetBFPC(_presenter.CurrentLAID)
 
         ' _bfpcname, printed on the visit form, is the counsellor of CurrentBFPCContact.
         ' Without a current contact it is empty. With a contact whose BFPC_ID matches nothing
@@ -232,9 +230,6 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                     Dim DOBData As New Label
                     Dim BirthWtLabel As New Label
                     Dim BirthWtData As New Label
-                    Dim currParticipant As ClinicServicesDataModule.Interface.BusinessEntities.cParticipant = _presenter.CurrentFamilyMember
-                    Dim infBornCount As Integer = _presenter.CurrentPregnancy.cInfantBornList.Count
-                    Dim currntInf As New ArrayList()
                     Dim infrName As String = inf.InfantFullName.Trim
                     Dim currPregid As Guid = inf.Preg_ID
 
@@ -460,10 +455,9 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                 pnlContact.Controls.Add(BFEquip)
 
                 For Each breastpump As ClinicServicesDataModule.Interface.BusinessEntities.cBreastPump In _presenter.CurrentPregnancy.cBreastPumpList
-                    Dim ReadonlySerializedInvItem As New OperationController.Interface.BusinessEntities.cSerializedInventoryItemReadOnly
+                    Dim ReadonlySerializedInvItem As OperationController.Interface.BusinessEntities.cSerializedInventoryItemReadOnly
                     Dim NonSerList As New ClientList(Of OperationController.Interface.BusinessEntities.cNonSerializedInventoryTypeReadonly)
-                    Dim SerItem_ID As New Guid
-                    SerItem_ID = Nothing
+                    Dim SerItem_ID As Guid = Nothing
                     ' The issued serial item is found through the participant's inventory
                     ' history: the entry whose ID equals SIIHIssued_ID supplies SII_ID. The
                     ' loop does not stop at a match, so the last matching entry wins. A pump
@@ -923,7 +917,6 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
     ''' therefore caught here as well.
     ''' </summary>
     Private Sub btnPrintSummary_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrintSummary.Click
-        Dim dlgPreview As New PrintPreviewDialog
         icontact = 0
         iVal = 0
         _currBreastpump = 0
@@ -934,7 +927,6 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
         nPageNo = 1
         _currentIndex = 0
         _pagesPrepared = False
-        dlgPreview.Document = _printDocument
         Try
 
             Call _printDocument.Print()
@@ -953,7 +945,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
     ''' </summary>
     Private Sub PreparePages(ByVal e As PrintPageEventArgs)
         Dim pages As New List(Of PrintSystemHelper.PrintPage)
-        Dim fonts As Font = New Drawing.Font("Arial", CSng(10), FontStyle.Regular)
+        Dim fonts As Font = New Drawing.Font("Arial", 10, FontStyle.Regular)
         Dim topMargin As Single = CSng(e.MarginBounds.Top / 100)
         Dim leftMargin As Single = CSng(e.MarginBounds.Left / 100)
         Dim bottomMargin As Single = CSng(e.MarginBounds.Bottom / 100)
@@ -1015,9 +1007,6 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                         Dim infantWeeksGestation As String = "NA"
 
                         For Each inf As ClinicServicesDataModule.Interface.BusinessEntities.cInfantBorn In _presenter.CurrentPregnancy.cInfantBornList
-                            Dim currParticipant As ClinicServicesDataModule.Interface.BusinessEntities.cParticipant = _presenter.CurrentFamilyMember
-                            Dim infBornCount As Integer = _presenter.CurrentPregnancy.cInfantBornList.Count
-                            Dim currntInf As New ArrayList()
                             Dim infrName As String = inf.InfantFullName
                             infantName = "NA"
                             infantDOB = "NA"
@@ -1155,9 +1144,8 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
                         ' and afterwards it holds the last pump's index.
                         If _presenter.CurrentPregnancy.cBreastPumpList.IndexOf(breastpump) >= iVal Then
                             iVal = _presenter.CurrentPregnancy.cBreastPumpList.IndexOf(breastpump)
-                            Dim ReadonlySerializedInvItem As New OperationController.Interface.BusinessEntities.cSerializedInventoryItemReadOnly
-                            Dim SerItem_ID As New Guid
-                            SerItem_ID = Nothing
+                            Dim ReadonlySerializedInvItem As OperationController.Interface.BusinessEntities.cSerializedInventoryItemReadOnly
+                            Dim SerItem_ID As Guid = Nothing
                             For Each invHistory As ClinicServicesDataModule.Interface.BusinessEntities.cSerializedInventoryItemHistory In _presenter.Participant.cSerializedInventoryItemHistoryList
                                 ' A Nothing SIIHIssued_ID makes this comparison Nothing, which
                                 ' If treats as False, so an unissued pump matches no history
@@ -1356,7 +1344,7 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
         Dim textFont As New Font("Arial", 10, FontStyle.Regular)
         Dim FontTitle As New Font("Arial", 12, FontStyle.Bold)
 
-        Dim headerHeight, headerWidth As Single
+        Dim headerHeight As Single
         ' MarginBounds is in hundredths of an inch. Dividing by 100 gives inches to match
         ' PageUnit Inch, so a left margin of 65 becomes 0.65.
         Dim topMargin As Single = CSng(e.MarginBounds.Top / 100)
@@ -1368,7 +1356,6 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
         Dim footerImageHeight As Single = 0.5
         Dim footerImageWidth As Single = 2
         Dim headerTextHeight As Single = 1
-        Dim linesPerPage As Single = (CSng(e.MarginBounds.Top / 100 + (e.MarginBounds.Height / 100) - 1))
         ' footerTextHeight is the margin height plus half an inch, and the footer image sits
         ' half an inch above that, at exactly the margin height. With a 950 margin height, the
         ' image is at 9.5 in and the page number at 10.0 in.
@@ -1805,7 +1792,6 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
     ''' NewPage, so a visit form printed any other way would start from stale values.
     ''' </summary>
     Private Sub btnPrintVisitForm_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrintVisitForm.Click
-        Dim dlgPreview As New PrintPreviewDialog
         visittotalpageno = 0
         _contact = 0
         tmpline = 0
@@ -1823,7 +1809,6 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
         currval = 0
         tmpvalcontact = 0
         _currcontact = 0
-        dlgPreview.Document = pdvisit
         Try
 
             Call pdvisit.Print()
@@ -1869,9 +1854,6 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
 
                     For Each inf As ClinicServicesDataModule.Interface.BusinessEntities.cInfantBorn In _presenter.CurrentPregnancy.cInfantBornList
 
-                        Dim currParticipant As ClinicServicesDataModule.Interface.BusinessEntities.cParticipant = _presenter.CurrentFamilyMember
-                        Dim infBornCount As Integer = _presenter.CurrentPregnancy.cInfantBornList.Count
-                        Dim currntInf As New ArrayList()
                         Dim infrName As String = inf.InfantFullName
                         infantName = "NA"
                         infantDOB = "NA"
@@ -1974,7 +1956,6 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
         Dim footerImageHeight As Single = 0.5
         Dim footerImageWidth As Single = 2
         Dim headerTextHeight As Single = 1
-        Dim linesPerPage As Single = CSng(topMargin + e.MarginBounds.Height / 100 - 1)
         Dim headerHeight As Single
         Dim footerTextHeight As Single = CSng(e.MarginBounds.Height / 100 + 0.5)
         Dim footerXPos As Single = 3
@@ -2057,52 +2038,48 @@ Partial Public Class BreastFeedingPeerCounselingSimmary
 
                                 If _infName.Count > 0 Then
                                     For x = 0 To _infName.Count - 1
-                                        If x >= x Then
-
-
-                                            ' The infant rows keep 0.3 in above the footer
-                                            ' image, where the later sections keep 0.2 in.
-                                            If headerHeight + 0.319417298 > (footerYPos - 0.3) Then
-                                                NewPage = True
-                                                e.HasMorePages = True
-                                                nPageNo += 1
-                                                _curr += 1
-                                                If _presenter.FooterImage IsNot Nothing Then
-                                                    g.DrawImage(_presenter.FooterImage, footerXPos, footerYPos, footerImageWidth, footerImageHeight)
-                                                End If
-
-                                                Exit For
-                                            Else
-                                                e.HasMorePages = False
-                                                NewPage = False
+                                        ' The infant rows keep 0.3 in above the footer
+                                        ' image, where the later sections keep 0.2 in.
+                                        If headerHeight + 0.319417298 > (footerYPos - 0.3) Then
+                                            NewPage = True
+                                            e.HasMorePages = True
+                                            nPageNo += 1
+                                            _curr += 1
+                                            If _presenter.FooterImage IsNot Nothing Then
+                                                g.DrawImage(_presenter.FooterImage, footerXPos, footerYPos, footerImageWidth, footerImageHeight)
                                             End If
 
-                                            If NewPage Then
-                                                Dim eArgs As New System.Drawing.Printing.QueryPageSettingsEventArgs(e.PageSettings)
-                                                Pd_QueryPageSettings(sender, eArgs)
-                                                headerHeight = headerTextHeight
-                                                If _presenter.HeaderImage IsNot Nothing Then
-                                                    g.DrawImage(_presenter.HeaderImage, leftMargin, topMargin, ImageWidth, ImageHeight)
-                                                End If
-                                                g.DrawString("WIC Program-BF PC Full Summary", fTitle, Brushes.Black, leftMargin + ImageWidth + 1, topMargin + 0.3)
-                                                headerHeight = headerHeight + 1
+                                            Exit For
+                                        Else
+                                            e.HasMorePages = False
+                                            NewPage = False
+                                        End If
 
+                                        If NewPage Then
+                                            Dim eArgs As New System.Drawing.Printing.QueryPageSettingsEventArgs(e.PageSettings)
+                                            Pd_QueryPageSettings(sender, eArgs)
+                                            headerHeight = headerTextHeight
+                                            If _presenter.HeaderImage IsNot Nothing Then
+                                                g.DrawImage(_presenter.HeaderImage, leftMargin, topMargin, ImageWidth, ImageHeight)
                                             End If
-
-                                            headerHeight = headerHeight + f.GetHeight(e.Graphics)
-                                            g.DrawString("Infant's Name:", f, Brushes.Black, leftMargin, headerHeight)
-                                            g.DrawString(CType(_infName(x), String), f, Brushes.Black, leftMargin + 1.2, headerHeight)
-                                            g.DrawString("DOB:", f, Brushes.Black, leftMargin + 4.8, headerHeight)
-                                            g.DrawString(CType(_DOB(x), String), f, Brushes.Black, leftMargin + 5.7, headerHeight)
-                                            headerHeight = headerHeight + f.GetHeight(e.Graphics)
-                                            g.DrawString("Weeks Gestation:", f, Brushes.Black, leftMargin, headerHeight)
-                                            g.DrawString(CType(_weeksGestation(x), String), f, Brushes.Black, leftMargin + 1.2, headerHeight)
-                                            g.DrawString("Birth Weight:", f, Brushes.Black, leftMargin + 4.8, headerHeight)
-                                            g.DrawString(CType(_birthWeight(x), String), f, Brushes.Black, leftMargin + 5.7, headerHeight)
-
-                                            headerHeight = headerHeight + f.GetHeight(e.Graphics)
+                                            g.DrawString("WIC Program-BF PC Full Summary", fTitle, Brushes.Black, leftMargin + ImageWidth + 1, topMargin + 0.3)
+                                            headerHeight = headerHeight + 1
 
                                         End If
+
+                                        headerHeight = headerHeight + f.GetHeight(e.Graphics)
+                                        g.DrawString("Infant's Name:", f, Brushes.Black, leftMargin, headerHeight)
+                                        g.DrawString(CType(_infName(x), String), f, Brushes.Black, leftMargin + 1.2, headerHeight)
+                                        g.DrawString("DOB:", f, Brushes.Black, leftMargin + 4.8, headerHeight)
+                                        g.DrawString(CType(_DOB(x), String), f, Brushes.Black, leftMargin + 5.7, headerHeight)
+                                        headerHeight = headerHeight + f.GetHeight(e.Graphics)
+                                        g.DrawString("Weeks Gestation:", f, Brushes.Black, leftMargin, headerHeight)
+                                        g.DrawString(CType(_weeksGestation(x), String), f, Brushes.Black, leftMargin + 1.2, headerHeight)
+                                        g.DrawString("Birth Weight:", f, Brushes.Black, leftMargin + 4.8, headerHeight)
+                                        g.DrawString(CType(_birthWeight(x), String), f, Brushes.Black, leftMargin + 5.7, headerHeight)
+
+                                        headerHeight = headerHeight + f.GetHeight(e.Graphics)
+
                                     Next
 
                                 Else
